@@ -120,7 +120,7 @@ Partial Public Class FrmMain
                     DgvUsers.ClearSelection()
                 End Using
             Else
-                If File.Exists(mStrSQLiteDBFile) = True Then
+                If File.Exists(mStrSQLiteDataDBFile) = True Then
                     Try
                         Dim SqlQuery = "SELECT * from users;"
                         Using connection As New SQLiteConnection(strSQLiteConnString)
@@ -275,7 +275,7 @@ Partial Public Class FrmMain
     Public Sub GetusersSwagger()
         Dim dtx As New DataTable
         Try
-            If File.Exists(mStrSQLiteDBFile) = True Then
+            If File.Exists(mStrSQLiteDataDBFile) = True Then
                 Try
                     Dim SqlQuery = "SELECT * from swagger;"
                     Using connection As New SQLiteConnection(strSQLiteConnString)
@@ -415,11 +415,11 @@ Partial Public Class FrmMain
 #Region "Config file"
 
     Public Function ReadCFGData() As Boolean
-        If File.Exists(strCfgFile) Then
+        If File.Exists(mPathCfgFile) Then
             Try
                 ' The loaded values overwrite strPath and mPathWEBAPI. The path text box is
                 ' therefore not the source of truth after this call.
-                AppCfgData = JsonConvert.DeserializeObject(Of CfgData)(File.ReadAllText(strCfgFile))
+                AppCfgData = JsonConvert.DeserializeObject(Of CfgData)(File.ReadAllText(mPathCfgFile))
                 strPath = AppCfgData.Path
                 strDBFile = AppCfgData.DBFile
                 strPassword = AppCfgData.Password
@@ -461,7 +461,7 @@ Partial Public Class FrmMain
                 AppCfgData.Roles = lstRoles
                 AppCfgData.LastUser = "admin"
                 Dim strJson As String = JsonConvert.SerializeObject(AppCfgData, Newtonsoft.Json.Formatting.Indented).ToString
-                Using writer As New StreamWriter(strCfgFile, False)
+                Using writer As New StreamWriter(mPathCfgFile, False)
                     writer.WriteLine(strJson)
                 End Using
                 ReadCFGData()

@@ -201,11 +201,11 @@ Partial Public Class FrmMain
 
         CboUserRoles.DataSource = Vars.lstRoles
 
-        VarsSubsFunc.mStrSQLiteDBFile = VarsSubsFunc.mPathWEBAPI + "Data\" + VarsSubsFunc.mStrSQLiteDBFileName
+        VarsSubsFunc.mStrSQLiteDataDBFile = VarsSubsFunc.mPathWEBAPI + "Data\" + VarsSubsFunc.mStrSQLiteDBFileName
         ' The connection string must be set before Create_db and the Get* readers below, because
         ' they read it.
-        Vars.strSQLiteConnString = "Data Source=" & VarsSubsFunc.mStrSQLiteDBFile & ";Version=3;New=False;Compress=True;"
-        VarsSubsFunc.mStrSQLiteConnString = Vars.strSQLiteConnString
+        Vars.strSQLiteConnString = "Data Source=" & VarsSubsFunc.mStrSQLiteDataDBFile & ";Version=3;New=False;Compress=True;"
+        VarsSubsFunc.mStrSQLiteDataDBConnString = Vars.strSQLiteConnString
 
         Clrdata(GrpBoxUsers.Controls)
         Clrdata(GrpBoxSwagger.Controls)
@@ -324,11 +324,11 @@ Partial Public Class FrmMain
 
         Try
 
-            If File.Exists(VarsSubsFunc.mStrSQLiteDBFile) Then
+            If File.Exists(VarsSubsFunc.mStrSQLiteDataDBFile) Then
 
                 Dim strSel As String = "SELECT * FROM params"
 
-                Using cnn As New SQLiteConnection(VarsSubsFunc.mStrSQLiteConnString)
+                Using cnn As New SQLiteConnection(VarsSubsFunc.mStrSQLiteDataDBConnString)
                     Using cmd As New SQLiteCommand(strSel, cnn)
                         cmd.CommandType = CommandType.Text
 
@@ -405,11 +405,11 @@ Partial Public Class FrmMain
 
         Try
 
-            If File.Exists(VarsSubsFunc.mStrSQLiteDBFile) Then
+            If File.Exists(VarsSubsFunc.mStrSQLiteDataDBFile) Then
 
                 Dim strSel As String = "SELECT * FROM params"
 
-                Using cnn As New SQLiteConnection(VarsSubsFunc.mStrSQLiteConnString)
+                Using cnn As New SQLiteConnection(VarsSubsFunc.mStrSQLiteDataDBConnString)
                     Using cmd As New SQLiteCommand(strSel, cnn)
                         cmd.CommandType = CommandType.Text
 
@@ -473,9 +473,9 @@ Partial Public Class FrmMain
 
         Try
 
-            If File.Exists(VarsSubsFunc.mStrSQLiteDBFile) Then
+            If File.Exists(VarsSubsFunc.mStrSQLiteDataDBFile) Then
 
-                Using cnnu As New SQLiteConnection(VarsSubsFunc.mStrSQLiteConnString)
+                Using cnnu As New SQLiteConnection(VarsSubsFunc.mStrSQLiteDataDBConnString)
                     Using cmdu As New SQLiteCommand(strUpt, cnnu)
                         cmdu.CommandType = CommandType.Text
 

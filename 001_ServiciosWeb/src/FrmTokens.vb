@@ -33,7 +33,7 @@ Public Class FrmTokens
         Try
             ' With no database file the grid stays empty and no message is shown; errors during
             ' the load are swallowed as well.
-            If System.IO.File.Exists(VarsSubsFunc.mStrSQLiteDBFile) Then
+            If System.IO.File.Exists(VarsSubsFunc.mStrSQLiteDataDBFile) Then
                 Try
                     Dim SQLStr As String = "SELECT * from tokens ORDER By id ASC;"
 

@@ -83,3 +83,48 @@ Public Class Userdata
     Public Property apiGroupId As Integer = -5
 
 End Class
+
+Public Class ServicesResponse
+    Public Property status As String
+    Public Property msg As String
+    Public Property sucess As Boolean
+    Public Property data As ClientData
+End Class
+
+Public Class UsersResponse
+    Public Property status As String
+    Public Property request As String
+    Public Property msg As String
+    Public Property username As String
+    Public Property count As Integer
+    Public Property users As List(Of Userdata)
+End Class
+
+Public Class UsersResponseIos
+    Public Property status As String
+    Public Property request As String
+    Public Property msg As String
+    Public Property username As String
+    Public Property count As Integer
+    Public Property users As List(Of UserdataIos)
+End Class
+
+Public Class UserdataIos
+    Public Property userId As Integer
+    Public Property username As String
+    Public Property name As String
+    Public Property email As String
+    Public Property role As String
+    Public Property roleId As Integer
+    Public Property cliente_cve As String
+    Public Property status As Integer
+    Public Property lastAccess As DateTime
+    Public Property lastIpaddr As String
+End Class
+
+Public Class User_PatchDataIos
+    Public Property cliente_cve As String
+    Public Property email As String
+    Public Property password As String
+    Public Property name As String
+End Class

@@ -39,4 +39,6 @@ Public Class JWT_Data
 
     Public Property JWT_SQLSVC_SERVER As String
 
+    Public Property JWT_WEBAPI_SERVER_URI As String
+
 End Class

@@ -564,9 +564,22 @@ SELECT 0"
     End Function
 
     Private Function GetClient(ByVal strId As String) As ClientsResponse
-        Dim objData As New ClientsResponse
+        'Los datos del cliente como los lee GetClients, logo incluido
+        Dim objData As ClientsResponse = GetClients("1")
 
-        objData.msg = strId
+        If objData.clients IsNot Nothing Then
+            objData.clients = objData.clients.FindAll(Function(c) c.numeroCliente = strId.Trim)
+            objData.count = objData.clients.Count
+            objData.number = strId
+            If objData.count = 0 Then
+                mDllMsg = "Cliente no encontrado. Cliente:" & strId
+                mDllStatus = "404"
+            Else
+                mDllMsg = "Datos del cliente."
+            End If
+            objData.msg = mDllMsg
+            objData.status = mDllStatus
+        End If
 
         Return objData
     End Function
@@ -662,9 +675,64 @@ SELECT 0"
     End Function
 
     Private Function UpdateClient(ByVal body As String) As ClientsResponse
-        Dim objData As New ClientsResponse
+        Dim postdata As Client_PostData = JsonConvert.DeserializeObject(Of Client_PostData)(body)
+        Dim objData As ClientsResponse = GetClient(postdata.numeroCliente)
 
-        objData.msg = body
+        'Sin cliente (o con error) responde lo que respondio GetClient
+        If objData.count <> 1 Then
+            Return objData
+        End If
+
+        Try
+            'Los campos que no trae el body conservan su valor
+            Dim cliente As ClientData = objData.clients(0)
+            JsonConvert.PopulateObject(body, cliente)
+
+            Dim StrQuery As String = "UPDATE servicios SET nombre = @nombre, nombreComercial = @nombreComercial, rfc = @rfc, zona = @zona, oficina = @oficina,
+certificados = @certificados, certificadosURL = @certificadosURL, recompensas = @recompensas, recompensasURL = @recompensasURL, facturacion = @facturacion,
+facturacionURL = @facturacionURL, ordenesWeb = @ordenesWeb, ordenesWebURL = @ordenesWebURL, reportes = @reportes, reportesURL = @reportesURL, logo = @logo WHERE id = @id"
+
+            Using cnt As New SqlConnection(mStrBDSvcConn)
+                Using cmd As New SqlCommand(StrQuery, cnt)
+                    With cmd.Parameters
+                        .Add("@nombre", SqlDbType.VarChar).Value = cliente.nombre
+                        .Add("@nombreComercial", SqlDbType.VarChar).Value = cliente.nombreComercial
+                        .Add("@rfc", SqlDbType.VarChar).Value = cliente.rfc
+                        .Add("@zona", SqlDbType.VarChar).Value = cliente.zona
+                        .Add("@oficina", SqlDbType.VarChar).Value = cliente.oficina
+                        .Add("@certificados", SqlDbType.Int).Value = cliente.certificados
+                        .Add("@certificadosURL", SqlDbType.VarChar).Value = cliente.certificadosURL
+                        .Add("@recompensas", SqlDbType.Int).Value = cliente.recompensas
+                        .Add("@recompensasURL", SqlDbType.VarChar).Value = cliente.recompensasURL
+                        .Add("@facturacion", SqlDbType.Int).Value = cliente.facturacion
+                        .Add("@facturacionURL", SqlDbType.VarChar).Value = cliente.facturacionURL
+                        .Add("@ordenesWeb", SqlDbType.Int).Value = cliente.ordenesWeb
+                        .Add("@ordenesWebURL", SqlDbType.VarChar).Value = cliente.ordenesWebURL
+                        .Add("@reportes", SqlDbType.Int).Value = cliente.reportes
+                        .Add("@reportesURL", SqlDbType.VarChar).Value = cliente.reportesURL
+                        .Add("@logo", SqlDbType.VarBinary, -1).Value = If(cliente.logo64 Is Nothing, DBNull.Value, Convert.FromBase64String(cliente.logo64))
+                        .Add("@id", SqlDbType.Int).Value = cliente.id
+                    End With
+                    cnt.Open()
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+
+            objData = GetClient(cliente.numeroCliente)
+            mDllMsg = "Cliente modificado. Cliente:" & cliente.numeroCliente
+            mDllStatus = "200"
+            objData.msg = mDllMsg
+            objData.status = mDllStatus
+            objData.request = mMethod
+
+        Catch ex As Exception
+            objData.count = 0
+            objData.status = "401"
+
+            mDllMsg = "Client PATCH Error!! N: " & postdata.numeroCliente & " //>> " & ex.Message()
+            mDllStatus = "401"
+            WriteErrorLog(mDllMsg & ex.Message)
+        End Try
 
         Return objData
     End Function

@@ -1,15 +1,21 @@
-Module Vars
+Public Module VarsSubsFunc
 
     ''' <summary>
-    ''' Drive root of the system folder, so on a C: system this is "C:\SybeDex\".
+    ''' Drive root of the system folder, so on a C: system this is "C:\SybeDex\". Mono has no system
+    ''' folder (its SystemDirectory is empty), so there it is the file-system root.
     ''' </summary>
-    Public mPathDocs As String = System.IO.Path.GetPathRoot(Environment.SystemDirectory) & "SybeDex\"
+    Public mPathDocs As String = If(Environment.SystemDirectory = "", "/", System.IO.Path.GetPathRoot(Environment.SystemDirectory)) & "SybeDex\"
 
     ''' <summary>
     ''' Initializers run in declaration order. Each path must stay below the ones it concatenates,
     ''' or it picks up an empty value.
     ''' </summary>
     Public mPathDocsPdv As String = mPathDocs & "WebApi_Svc\"
+
+    ''' <summary>
+    ''' The API folder the admin tool works on; it starts as mPathDocsPdv.
+    ''' </summary>
+    Public mPathWEBAPI As String = mPathDocsPdv
 
     ''' <summary>
     ''' Resolves to the same folder as mPathDocsPdv &amp; "Cfg\", though it is built from mPathDocs.
