@@ -114,3 +114,15 @@ Public Module TestEnv
     End Sub
 
 End Module
+
+Public Module UiActions
+
+    ''' <summary>
+    ''' A click on a control that has no PerformClick, such as a label.
+    ''' </summary>
+    Public Sub ClickOn(ctrl As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctrl, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
+End Module
