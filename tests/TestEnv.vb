@@ -16,7 +16,7 @@ Public Module TestEnv
     Public ApiFolder As String
     Public DataFolder As String
 
-    Public Sub Fresh(Optional withJwtFile As Boolean = True)
+    Public Sub Fresh(Optional withJwtFile As Boolean = True, Optional withTables As Boolean = True)
         SqlConnection.ClearAllPools()
         If server IsNot Nothing Then server.Stop()
         Dim root As String = Path.Combine(Path.GetTempPath(), "backend-tests", Guid.NewGuid.ToString("N"))
@@ -35,6 +35,8 @@ Public Module TestEnv
         mStrSQLiteDataDBConnString = "Data Source=" & mStrSQLiteDataDBFile & ";Version=3;New=False;Compress=True;"
         mStrBDSvcConn = Nothing
         mStrBDPolConn = Nothing
+        mStrBDDatConn = Nothing
+        mStrBDStatCon = Nothing
         File.WriteAllText(mPathCfgFile, JsonConvert.SerializeObject(New CfgData With {
             .Path = ApiFolder, .DBFile = "PdvData.db", .Password = SimpleHash.ComputeHash("", "SHA256", Nothing),
             .Roles = New List(Of String) From {"readonly", "users", "reports", "mods", "admins"}, .LastUser = "admin"}))
@@ -44,7 +46,7 @@ Public Module TestEnv
                 .JWT_SQL_LICENSE = "LIC", .JWT_SECRET_KEY = "secret", .JWT_ISSUER_TOKEN = "https://localhost",
                 .JWT_AUDIENCE_TOKEN = "https://localhost", .JWT_EXPIRE_MINUTES = 5, .JWT_WEBAPI_SERVER_URI = "https://api.test/api"}))
             ReadJWTParameters()
-            Create_MSSQL_Db()
+            If withTables Then Create_MSSQL_Db()
         End If
     End Sub
 
@@ -122,6 +124,21 @@ Public Module UiActions
     ''' </summary>
     Public Sub ClickOn(ctrl As Control)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctrl, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
+End Module
+
+Public Module UiTabs
+
+    ''' <summary>
+    ''' The JWT, Swagger and Groups tabs, shown as a user shows them (three label clicks).
+    ''' </summary>
+    Public Sub ShowHiddenTabs(frm As FrmMain, tab As TabPage)
+        ClickOn(frm.Label12)
+        ClickOn(frm.Label26)
+        ClickOn(frm.Label32)
+        frm.Swagger_Tabs.SelectedTab = tab
         Application.DoEvents()
     End Sub
 

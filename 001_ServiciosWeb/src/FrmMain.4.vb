@@ -230,7 +230,7 @@ Partial Public Class FrmMain
 
         bolReadData = True
 
-        Vars.JwtCfgData = JsonConvert.DeserializeObject(Of JWT_Data)(File.ReadAllText(VarsSubsFunc.mStrJWTParametersFile))
+        If bolJWTConfigFile Then Vars.JwtCfgData = JsonConvert.DeserializeObject(Of JWT_Data)(File.ReadAllText(VarsSubsFunc.mStrJWTParametersFile))
 
         JWT_SQLITE_PASSWORD = Vars.JwtCfgData.JWT_SQLITE_PASSWORD
         JWT_AUDIENCE_TOKEN = Vars.JwtCfgData.JWT_AUDIENCE_TOKEN

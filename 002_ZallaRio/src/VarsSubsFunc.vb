@@ -212,6 +212,7 @@ CREATE TABLE IF NOT EXISTS kardex (id INTEGER PRIMARY KEY AUTOINCREMENT, fecha D
     ''' Whether the point-of-sale server (mStrBDPolConn) has the database.
     ''' </summary>
     Public Function DatabaseExists(strDatabase As String) As Boolean
+        If String.IsNullOrEmpty(mStrBDPolConn) Then Return False
         Try
             Dim csb As New SqlConnectionStringBuilder(mStrBDPolConn) With {.InitialCatalog = "master"}
             Using cnn As New SqlConnection(csb.ConnectionString)
@@ -229,8 +230,10 @@ CREATE TABLE IF NOT EXISTS kardex (id INTEGER PRIMARY KEY AUTOINCREMENT, fecha D
     ''' <summary>
     ''' Creates the BDSvc database on mStrSQLSvcServer and its tables where missing.
     ''' Usuarios keeps cliente_cve and estado at the indexes 7 and 8, servicios keeps logo at 17.
+    ''' Nothing to do while the JWT file has not been read.
     ''' </summary>
     Public Sub Create_MSSQL_Db()
+        If String.IsNullOrEmpty(mStrBDSvcConn) Then Exit Sub
         Dim tables As New Dictionary(Of String, String) From {
             {"Usuarios", "id INT IDENTITY(1,1) PRIMARY KEY, usuario NVARCHAR(100) NOT NULL, password NVARCHAR(200) NOT NULL DEFAULT '', nombre NVARCHAR(200) NOT NULL DEFAULT '',
  email NVARCHAR(200) NOT NULL DEFAULT '', rol NVARCHAR(50) NOT NULL DEFAULT '', rol_id INT NOT NULL DEFAULT 0, cliente_cve NVARCHAR(20) NOT NULL DEFAULT '',
