@@ -125,6 +125,9 @@ Partial Public Class FrmMain
                         Dim SqlQuery = "SELECT * from users;"
                         Using connection As New SQLiteConnection(strSQLiteConnString)
                             Dim adapter As New SQLiteDataAdapter(SqlQuery, connection)
+                            ' A new table, as on SQL Server: filling the old one would append
+                            ' these rows to those already listed.
+                            dtUsers = New DataTable
                             adapter.Fill(dtUsers)
                             DgvUsers.DataSource = Nothing
                             dgvFormat(DgvUsers)
