@@ -367,13 +367,18 @@ Public Class UsersTabTests
         Application.DoEvents()
         Dim suc = Application.OpenForms.OfType(Of FrmSucAdicionales)().Single()
         Assert.Equal("2 - beto", suc.LblUser.Text)
-        suc.TxbCliente.Text = "000101"
-        suc.TxbSucursales.Text = "5"
-        suc.TxbSU.Text = "1"
-        suc.BtnAdd.PerformClick()
+        For Each n In {"5", "3"}
+            suc.TxbCliente.Text = "000101"
+            suc.TxbSucursales.Text = n
+            suc.TxbSU.Text = "1"
+            suc.BtnAdd.PerformClick()
+        Next
+        Assert.Equal("G:2  S:8  SU:1", frm.LblSucAd.Text)
+        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(suc.DgvSuc, {New DataGridViewCellEventArgs(0, 0)})
+        suc.BtnDel.PerformClick()
         suc.Close()
 
-        Assert.Equal("G:1  S:5  SU:1", frm.LblSucAd.Text)
+        Assert.Equal("G:1  S:3  SU:1", frm.LblSucAd.Text)
         Assert.Equal(2L, CLng(Sql("SELECT usuarioId FROM UsuariosSucursales")))
         frm.Close()
     End Sub
