@@ -39,7 +39,6 @@ Public Class UsersTabTests
         Assert.Equal("1 - Norte", frm.CboGpos.Text)
         Assert.Equal("G:2  S:7  SU:2", frm.LblSucAd.Text)
         Assert.True(frm.TxbUserEmail.Enabled)
-        Assert.False(frm.TxbUserName.Enabled)
         For Each b In {frm.BtnSaveUsr, frm.BtnDelUser, frm.BtnUsersClear, frm.BtnResetUserPass, frm.BtnChangeUserPass,
                        frm.BtnTokensUser, frm.BtnUpdateUser, frm.BtnApiUsers, frm.BtnSucAdicionales}
             Assert.True(b.Enabled, b.Name)
@@ -91,7 +90,6 @@ Public Class UsersTabTests
         frm.CboUserClients.SelectedIndex = 1
         Assert.Equal("000101@empresa.example", frm.TxbUserName.Text)
         Assert.Equal("Tienda Uno", frm.TxbUserName_2.Text)
-        Assert.Equal("Tienda Uno", frm.TxbUserClientName.Text)
         frm.Close()
     End Sub
 
@@ -181,7 +179,6 @@ Public Class UsersTabTests
 
         Assert.Equal(1, shown.Count)
         Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM Usuarios")))
-        Assert.True(frm.TxbUserName.Enabled) ' still the new user's group
         frm.Close()
     End Sub
 
@@ -212,7 +209,7 @@ Public Class UsersTabTests
             Assert.Equal("zoe@new.test", SqliteScalar("SELECT email FROM users WHERE username = 'zoe'"))
             Assert.Equal(2, frm.DgvUsers.Rows.Count)
 
-            Drive(Sub() frm.BtnDelUser.PerformClick(), answerYes:=True)
+            frm.BtnDelUser.PerformClick()
             Assert.Equal(0L, CLng(SqliteScalar("SELECT COUNT(*) FROM users WHERE username = 'zoe'")))
             Assert.Equal(1, frm.DgvUsers.Rows.Count)
             Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM Usuarios")))
@@ -225,16 +222,13 @@ Public Class UsersTabTests
     ' ---- delete ----
 
     <Fact>
-    Public Sub Delete_removes_the_picked_user_once_confirmed()
+    Public Sub Delete_removes_the_picked_user()
         TestEnv.Fresh()
         Sql("INSERT INTO Usuarios (usuario, rol) VALUES ('ana', 'users'), ('beto', 'users')")
         Dim frm = OpenMain()
         PickRow(frm, "ana")
 
-        Drive(Sub() frm.BtnDelUser.PerformClick(), answerYes:=False)
-        Assert.Equal(2L, CLng(Sql("SELECT COUNT(*) FROM Usuarios")))
-
-        Drive(Sub() frm.BtnDelUser.PerformClick(), answerYes:=True)
+        frm.BtnDelUser.PerformClick()
         Assert.Equal("beto", Sql("SELECT group_concat(usuario) FROM Usuarios"))
         Assert.Equal(1, frm.DgvUsers.Rows.Count)
         Assert.Equal("", frm.TxbUserName.Text)
@@ -252,7 +246,7 @@ Public Class UsersTabTests
         NewUser(frm, "ana", "Ana", "users", 1)
         Assert.False(CheckUserPass("ana", ""))
 
-        Drive(Sub() frm.BtnResetUserPass.PerformClick(), answerYes:=True)
+        Drive(Sub() frm.BtnResetUserPass.PerformClick())
         Assert.True(CheckUserPass("ana", ""))
 
         Dim shownUser As String = Nothing, wrongError As String = Nothing
@@ -424,11 +418,10 @@ Public Class UsersTabTests
 
     ''' <summary>
     ''' Runs the action; each modal dialog it opens is handed to inspect from the message loop (so
-    ''' the dialog may itself open message boxes, which are answered too) and then closed. A
-    ''' message box is answered Yes when answerYes and it has that button. Returns the titles of the
-    ''' message boxes seen.
+    ''' the dialog may itself open message boxes, which are closed too) and then closed. Returns
+    ''' the titles of the message boxes seen.
     ''' </summary>
-    Private Shared Function Drive(action As Action, Optional inspect As Action(Of Form) = Nothing, Optional answerYes As Boolean = False) As List(Of String)
+    Private Shared Function Drive(action As Action, Optional inspect As Action(Of Form) = Nothing) As List(Of String)
         Dim boxes As New List(Of String)
         Dim seen As New List(Of Form)
         Dim timer As New Timer With {.Interval = 100}
@@ -442,11 +435,6 @@ Public Class UsersTabTests
                         Sub()
                             If dlg.GetType().Assembly Is GetType(Form).Assembly Then
                                 boxes.Add(dlg.Text)
-                                Dim yes = dlg.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.Text.Replace("&", "") = "Yes")
-                                If answerYes AndAlso yes IsNot Nothing Then
-                                    yes.PerformClick()
-                                    Return
-                                End If
                             ElseIf inspect IsNot Nothing Then
                                 inspect(dlg)
                             End If

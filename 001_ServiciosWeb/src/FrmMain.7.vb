@@ -79,8 +79,6 @@ Partial Public Class FrmMain
         End If
 
         UsersGroupEditable()
-        ' A saved user keeps its name: tokens, the Kardex and the API groups know it by it.
-        TxbUserName.Enabled = False
         UsersButtons(True)
 
     End Sub
@@ -167,21 +165,6 @@ Partial Public Class FrmMain
         bolCbo = True
 
         If intIdx > 0 AndAlso Not IsDBNull(CboUserClients.SelectedValue) Then
-            TxbUserClientName.Text = CStr(CboUserClients.SelectedValue)
-        Else
-            TxbUserClientName.Clear()
-        End If
-    End Sub
-
-    ''' <summary>
-    ''' TxbUserClientName follows the client chosen in the group (CboClients_SelectedIndexChanged
-    ''' proposes a new user's names from it); bolCbo is off while the combo is rebound.
-    ''' </summary>
-    Private Sub CboUserClients_ShowClientName(sender As Object, e As EventArgs) Handles CboUserClients.SelectedIndexChanged
-        If Not bolCbo Then
-            Exit Sub
-        End If
-        If CboUserClients.SelectedIndex > 0 AndAlso CboUserClients.SelectedValue IsNot Nothing AndAlso Not IsDBNull(CboUserClients.SelectedValue) Then
             TxbUserClientName.Text = CStr(CboUserClients.SelectedValue)
         Else
             TxbUserClientName.Clear()
@@ -351,10 +334,6 @@ Partial Public Class FrmMain
             MsgBox("Falta el usuario.", MsgBoxStyle.Exclamation)
             Exit Sub
         End If
-        If CboUserRoles.SelectedIndex < 0 Then
-            MsgBox("Falta el rol del usuario.", MsgBoxStyle.Exclamation)
-            Exit Sub
-        End If
         If Not bolAddNewUser AndAlso Not IsNumeric(TxbUserID.Text) Then
             Exit Sub
         End If
@@ -449,18 +428,19 @@ SELECT 0"
     End Function
 
     ''' <summary>
-    ''' Writes what the group shows over the Usuarios row (its name and password stay); returns the
-    ''' rows changed.
+    ''' Writes what the group shows over the Usuarios row (its password stays); returns the rows
+    ''' changed.
     ''' </summary>
     Function MSSQLUpdateUser(intUserId As Integer) As Integer
 
-        Dim strQ As String = "UPDATE Usuarios SET nombre = @nombre, email = @email, rol = @rol, rol_id = @rol_id, cliente_cve = @cliente_cve, estado = @estado,
+        Dim strQ As String = "UPDATE Usuarios SET usuario = @usuario, nombre = @nombre, email = @email, rol = @rol, rol_id = @rol_id, cliente_cve = @cliente_cve, estado = @estado,
  soloDatosHoy = @soloDatosHoy, usarRangoMinutos = @usarRangoMinutos, rangoMinutos = @rangoMinutos, apiUsuariosMod = @apiUsuariosMod, apiGrupoId = @apiGrupoId
  WHERE id = @id"
 
         Using cn As New SqlConnection(mStrBDSvcConn)
             Using cmd As New SqlCommand(strQ, cn)
                 cmd.Parameters.Add("@id", SqlDbType.Int).Value = intUserId
+                cmd.Parameters.Add("@usuario", SqlDbType.NVarChar).Value = TxbUserName.Text.Trim
                 AddUserParameters(cmd)
                 cn.Open()
                 Return cmd.ExecuteNonQuery()
@@ -512,8 +492,9 @@ SELECT 0"
     Function SQLiteUpdateUser(intUserId As Integer) As Integer
 
         Using cnn As New SQLiteConnection(Vars.strSQLiteConnString)
-            Using cmd As New SQLiteCommand("UPDATE users SET email = @email, role = @role, roleid = @roleid, status = @status WHERE id = @id;", cnn)
+            Using cmd As New SQLiteCommand("UPDATE users SET username = @username, email = @email, role = @role, roleid = @roleid, status = @status WHERE id = @id;", cnn)
                 cmd.Parameters.AddWithValue("@id", intUserId)
+                cmd.Parameters.AddWithValue("@username", TxbUserName.Text.Trim)
                 AddSQLiteUserParameters(cmd)
                 cnn.Open()
                 Return cmd.ExecuteNonQuery()
@@ -535,9 +516,6 @@ SELECT 0"
     Private Sub BtnDelUser_Click(sender As Object, e As EventArgs) Handles BtnDelUser.Click
 
         If Not IsNumeric(TxbUserID.Text) Then
-            Exit Sub
-        End If
-        If MsgBox("¿Borrar el usuario " & TxbUserName.Text.Trim & "?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then
             Exit Sub
         End If
 
@@ -580,9 +558,6 @@ SELECT 0"
     Private Sub BtnResetUserPass_Click(sender As Object, e As EventArgs) Handles BtnResetUserPass.Click
 
         If Not IsNumeric(TxbUserID.Text) Then
-            Exit Sub
-        End If
-        If MsgBox("¿Borrar la contraseña del usuario " & TxbUserName.Text.Trim & "?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then
             Exit Sub
         End If
 
