@@ -593,6 +593,7 @@ Partial Public Class FrmMain
 
                 Vars.dtClientsPol.DefaultView.Sort = rowFilter
                 Vars.dtClientsPol = Vars.dtClientsPol.DefaultView.ToTable()
+                Vars.idxClientsPol = BuildIndex(Vars.dtClientsPol, 0)
 
                 CboClientsPol.DataSource = Vars.dtClientsPol
                 CboClientsPol.DisplayMember = Vars.dtClientsPol.Columns("cve_nom").ToString

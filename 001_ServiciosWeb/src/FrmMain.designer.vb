@@ -1692,7 +1692,7 @@ Partial Class FrmMain
         '
         'CboClientsPol
         '
-        Me.CboClientsPol.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.CboClientsPol.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDown
         Me.CboClientsPol.DropDownWidth = 300
         Me.CboClientsPol.FormattingEnabled = True
         Me.CboClientsPol.Location = New System.Drawing.Point(109, 199)

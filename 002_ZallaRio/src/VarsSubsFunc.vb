@@ -52,6 +52,7 @@ Partial Public Module VarsSubsFunc
             JWT_Paratemers_Data = JsonConvert.DeserializeObject(Of JWT_Data)(File.ReadAllText(mStrJWTParametersFile))
             mStrSQLPolServer = JWT_Paratemers_Data.JWT_SQLPOL_SERVER
             mStrSQLSvcServer = JWT_Paratemers_Data.JWT_SQLSVC_SERVER
+            mStrSQLLicense = JWT_Paratemers_Data.JWT_SQL_LICENSE
             mStrBDPolConn = SqlConnString(mStrSQLPolServer, mStrSQLBDPolName)
             mStrBDSvcConn = SqlConnString(mStrSQLSvcServer, mStrSQLBDSvcName)
             mStrBDDatConn = mStrBDSvcConn
