@@ -96,13 +96,18 @@ Public Module TestEnv
     ''' </summary>
     Public Sub WithDialogs(Of T As Form)(action As Action, Optional inspect As Action(Of T) = Nothing)
         Dim seen As New List(Of Form)
-        Dim timer As New Timer With {.Interval = 200}
+        Dim timer As New Timer With {.Interval = 100}
+        ' Each dialog is handled from the message loop, so that it may open message boxes itself.
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                        If f.Modal AndAlso Not seen.Contains(f) Then
                                            seen.Add(f)
-                                           If TypeOf f Is T AndAlso inspect IsNot Nothing Then inspect(CType(CObj(f), T))
-                                           f.Close()
+                                           Dim dlg As Form = f
+                                           dlg.BeginInvoke(New MethodInvoker(
+                                               Sub()
+                                                   If TypeOf dlg Is T AndAlso inspect IsNot Nothing Then inspect(CType(CObj(dlg), T))
+                                                   If dlg.Visible Then dlg.Close()
+                                               End Sub))
                                        End If
                                    Next
                                End Sub

@@ -175,9 +175,10 @@ Public Class UsersTabTests
         Sql("INSERT INTO Usuarios (usuario, rol) VALUES ('Ana', 'users')")
         Dim frm = OpenMain()
 
-        Dim shown = Drive(Sub() NewUser(frm, "ana", "Otra", "users", 0))
+        Dim shown As Integer = 0
+        WithDialogs(Of Form)(Sub() NewUser(frm, "ana", "Otra", "users", 0), Sub(f) shown += 1)
 
-        Assert.Equal(1, shown.Count)
+        Assert.Equal(1, shown)
         Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM Usuarios")))
         frm.Close()
     End Sub
@@ -246,14 +247,12 @@ Public Class UsersTabTests
         NewUser(frm, "ana", "Ana", "users", 1)
         Assert.False(CheckUserPass("ana", ""))
 
-        Drive(Sub() frm.BtnResetUserPass.PerformClick())
+        WithDialogs(Of Form)(Sub() frm.BtnResetUserPass.PerformClick())
         Assert.True(CheckUserPass("ana", ""))
 
         Dim shownUser As String = Nothing, wrongError As String = Nothing
-        Drive(Sub() frm.BtnChangeUserPass.PerformClick(),
-              Sub(f)
-                  Dim c = TryCast(f, FrmChgPassWd)
-                  If c Is Nothing Then Return
+        WithDialogs(Of FrmChgPassWd)(Sub() frm.BtnChangeUserPass.PerformClick(),
+              Sub(c)
                   shownUser = c.TxbCurrentUser.Text
                   c.txbOldPass.Text = "wrong"
                   c.txbNewPass.Text = "Nueva#1"
@@ -282,10 +281,8 @@ Public Class UsersTabTests
         PickRow(frm, "beto")
 
         Dim rows As Integer = -1, user As String = Nothing
-        Drive(Sub() frm.BtnTokensUser.PerformClick(),
-              Sub(f)
-                  Dim t = TryCast(f, FrmTokens)
-                  If t Is Nothing Then Return
+        WithDialogs(Of FrmTokens)(Sub() frm.BtnTokensUser.PerformClick(),
+              Sub(t)
                   rows = t.DGVTokens.Rows.Count
                   user = t.TxbUsername.Text
               End Sub)
@@ -306,11 +303,7 @@ Public Class UsersTabTests
         PickRow(frm, "ana")
 
         Dim count As String = Nothing
-        Drive(Sub() frm.BtnUpdateUser.PerformClick(),
-              Sub(f)
-                  Dim v = TryCast(f, FrmValidaciones)
-                  If v IsNot Nothing Then count = v.LblCount.Text
-              End Sub)
+        WithDialogs(Of FrmValidaciones)(Sub() frm.BtnUpdateUser.PerformClick(), Sub(v) count = v.LblCount.Text)
 
         Assert.Equal("Cardex", frm.BtnUpdateUser.Text)
         Assert.Equal("2", count)
@@ -332,10 +325,8 @@ Public Class UsersTabTests
         frm.CboGpos.SelectedIndex = 1
 
         Dim userId As String = Nothing, groupId As String = Nothing, groupDesc As String = Nothing
-        Drive(Sub() frm.BtnApiUsers.PerformClick(),
-              Sub(f)
-                  Dim a = TryCast(f, FrmApiUsuarios)
-                  If a Is Nothing Then Return
+        WithDialogs(Of FrmApiUsuarios)(Sub() frm.BtnApiUsers.PerformClick(),
+              Sub(a)
                   userId = a.TxbUserID.Text
                   groupId = a.TxbGrupoId.Text
                   groupDesc = a.TxbGrupoDesc.Text
@@ -415,41 +406,5 @@ Public Class UsersTabTests
         Next
         Application.DoEvents()
     End Sub
-
-    ''' <summary>
-    ''' Runs the action; each modal dialog it opens is handed to inspect from the message loop (so
-    ''' the dialog may itself open message boxes, which are closed too) and then closed. Returns
-    ''' the titles of the message boxes seen.
-    ''' </summary>
-    Private Shared Function Drive(action As Action, Optional inspect As Action(Of Form) = Nothing) As List(Of String)
-        Dim boxes As New List(Of String)
-        Dim seen As New List(Of Form)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                    If Not f.Modal OrElse seen.Contains(f) Then Continue For
-                    seen.Add(f)
-                    Dim dlg = f
-                    dlg.BeginInvoke(New MethodInvoker(
-                        Sub()
-                            If dlg.GetType().Assembly Is GetType(Form).Assembly Then
-                                boxes.Add(dlg.Text)
-                            ElseIf inspect IsNot Nothing Then
-                                inspect(dlg)
-                            End If
-                            If dlg.Visible Then dlg.Close()
-                        End Sub))
-                Next
-            End Sub
-        timer.Start()
-        Try
-            action()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-        Return boxes
-    End Function
 
 End Class
