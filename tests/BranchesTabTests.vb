@@ -87,6 +87,21 @@ Public Class BranchesTabTests
     End Sub
 
     <Fact>
+    Public Sub The_branches_grid_scrolled_sideways_reloads_on_a_clients_click()
+        Dim frm = OpenSuc()
+        frm.BtnAll.PerformClick()
+        Application.DoEvents()
+        ' A pick of the last column scrolls the grid sideways.
+        frm.DGVSuc.CurrentCell = frm.DGVSuc.Rows(0).Cells("ultimaActualizacion")
+        Application.DoEvents()
+        CellClick(frm.DGVCli, 1)
+        Application.DoEvents()
+        Assert.True(frm.Visible)
+        Assert.Equal(1, frm.DGVSuc.Rows.Count)
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub A_branch_click_picks_it_and_enables_its_buttons()
         Dim frm = OpenSuc()
         frm.BtnAll.PerformClick()

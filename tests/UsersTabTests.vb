@@ -342,6 +342,56 @@ Public Class UsersTabTests
     End Sub
 
     <Fact>
+    Public Sub Api_users_add_pick_delete_and_toggle_reload_the_clients_grid_in_place()
+        Dim frm = OpenApiUsers()
+        Dim rows As New List(Of Integer), shown As New List(Of Boolean), errors As New List(Of Exception)
+        ' Where the program would end, the exception is kept and the test goes on to fail.
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(s, e) errors.Add(e.Exception)
+        AddHandler Application.ThreadException, onError
+        WithDialogs(Of FrmApiUsuarios)(Sub() frm.BtnApiUsers.PerformClick(),
+              Sub(a)
+                  For Each i In {1, 2}
+                      a.CboApiClients.SelectedIndex = i
+                      a.BtnSucAdicionales.PerformClick()
+                  Next
+                  rows.Add(a.DgvApiSucs.Rows.Count)
+                  ' Widened by the user, the description scrolls the grid sideways when picked.
+                  a.DgvApiSucs.Columns("descripcionCliente").Width = 600
+                  a.DgvApiSucs.CurrentCell = a.DgvApiSucs.Rows(0).Cells("descripcionCliente")
+                  ClickCell(a.DgvApiSucs, a.DgvApiSucs.Columns("descripcionCliente").Index, 0)
+                  a.BtnDel.PerformClick()
+                  Application.DoEvents()
+                  rows.Add(a.DgvApiSucs.Rows.Count)
+                  a.ChkApiUsers.Checked = True
+                  Application.DoEvents()
+                  shown.Add(a.Visible)
+              End Sub)
+        RemoveHandler Application.ThreadException, onError
+
+        Assert.Empty(errors)
+        Assert.Equal({2, 1}, rows)
+        Assert.Equal({True}, shown)
+        Assert.Equal("000202", Sql("SELECT group_concat(clienteId) FROM GruposClientes"))
+        Assert.Equal(1L, CLng(Sql("SELECT apiUsuariosMod FROM Usuarios")))
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Api_users_save_a_typed_key_after_a_combo_pick()
+        Dim frm = OpenApiUsers()
+        WithDialogs(Of FrmApiUsuarios)(Sub() frm.BtnApiUsers.PerformClick(),
+              Sub(a)
+                  a.CboApiClients.SelectedIndex = 1
+                  a.BtnSucAdicionales.PerformClick()
+                  a.TxbApiClients.Text = "000202"
+                  a.BtnSucAdicionales.PerformClick()
+              End Sub)
+
+        Assert.Equal("000101,000202", Sql("SELECT group_concat(clienteId) FROM GruposClientes"))
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub Additional_branches_open_for_the_picked_user()
         TestEnv.Fresh()
         Sql("INSERT INTO Usuarios (usuario, rol) VALUES ('ana', 'users'), ('beto', 'users')")
@@ -369,6 +419,20 @@ Public Class UsersTabTests
     End Sub
 
     ' ---- helpers ----
+
+    ''' <summary>
+    ''' FrmMain with user ana picked and group Norte chosen, ready for "Api Usuarios".
+    ''' </summary>
+    Private Shared Function OpenApiUsers() As FrmMain
+        TestEnv.Fresh()
+        SeedClients()
+        Sql("INSERT INTO Grupos (Descripcion) VALUES ('Norte')")
+        Sql("INSERT INTO Usuarios (usuario, rol, apiUsuariosMod) VALUES ('ana', 'users', 0)")
+        Dim frm = OpenMain()
+        PickRow(frm, "ana")
+        frm.CboGpos.SelectedIndex = 1
+        Return frm
+    End Function
 
     Private Shared Sub SeedClients()
         Sql("INSERT INTO servicios (cliente_cve, nombre, nombreComercial) VALUES ('000101', 'Tienda Uno SA', 'Tienda Uno'), ('000202', 'Tienda Dos SA', 'Tienda Dos')")

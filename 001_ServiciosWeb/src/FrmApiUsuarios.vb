@@ -81,7 +81,7 @@ Public Class FrmApiUsuarios
         intId = -1
         dgvIndex = -1
 
-        CboApiClients.SelectedIndex = -1
+        SelectComboIndex(CboApiClients, -1)
         TxbApiClients.Clear()
         TxbClienteDescripcion.Clear()
         BtnDel.Enabled = False
@@ -130,7 +130,8 @@ Public Class FrmApiUsuarios
             Next
 
             dgv.ClearSelection()
-            dgv.Refresh()
+            ' Under Mono, painting a grid left with no columns after a sideways scroll throws.
+            If dgv.ColumnCount > 0 Then dgv.Refresh()
         Catch ex As Exception
         End Try
     End Sub

@@ -339,7 +339,8 @@ Public Class FrmData
                 End If
             Next
             DGVStats.ClearSelection()
-            DGVStats.Refresh()
+            ' Under Mono, painting a grid left with no columns after a sideways scroll throws.
+            If DGVStats.ColumnCount > 0 Then DGVStats.Refresh()
         Catch ex As Exception
 
         End Try

@@ -309,7 +309,8 @@ Partial Public Class FrmMain
 
             ' Clearing the selection means no row shows as selected after the grid is formatted.
             dgv.ClearSelection()
-            dgv.Refresh()
+            ' Under Mono, painting a grid left with no columns after a sideways scroll throws.
+            If dgv.ColumnCount > 0 Then dgv.Refresh()
         Catch ex As Exception
 
         End Try

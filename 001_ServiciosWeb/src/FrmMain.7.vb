@@ -197,16 +197,6 @@ Partial Public Class FrmMain
         SelectComboIndex(CboGpos, intIdx)
     End Sub
 
-    ''' <summary>
-    ''' On a bound combo the first -1 only moves it to its first item: "no choice" takes a second.
-    ''' </summary>
-    Sub SelectComboIndex(cbo As ComboBox, intIdx As Integer)
-        cbo.SelectedIndex = intIdx
-        If intIdx = -1 AndAlso cbo.SelectedIndex <> -1 Then
-            cbo.SelectedIndex = -1
-        End If
-    End Sub
-
 #End Region
 
 #Region "Group state"

@@ -200,7 +200,8 @@ Public Class FrmTokens
                 End If
             Next
             DGVTokens.ClearSelection()
-            DGVTokens.Refresh()
+            ' Under Mono, painting a grid left with no columns after a sideways scroll throws.
+            If DGVTokens.ColumnCount > 0 Then DGVTokens.Refresh()
         Catch ex As Exception
 
         End Try

@@ -146,6 +146,16 @@ Module Vars
         Return If(obj Is Nothing OrElse IsDBNull(obj), String.Empty, obj.ToString)
     End Function
 
+    ''' <summary>
+    ''' On a bound combo the first -1 only moves it to its first item: "no choice" takes a second.
+    ''' </summary>
+    Public Sub SelectComboIndex(cbo As ComboBox, intIdx As Integer)
+        cbo.SelectedIndex = intIdx
+        If intIdx = -1 AndAlso cbo.SelectedIndex <> -1 Then
+            cbo.SelectedIndex = -1
+        End If
+    End Sub
+
 End Module
 
 ''' <summary>
