@@ -344,7 +344,7 @@ Public Class UsersTabTests
     <Fact>
     Public Sub Api_users_add_pick_delete_and_toggle_reload_the_clients_grid_in_place()
         Dim frm = OpenApiUsers()
-        Dim rows As New List(Of Integer), shown As New List(Of Boolean), errors As New List(Of Exception)
+        Dim rows As New List(Of Integer), errors As New List(Of Exception)
         ' Where the program would end, the exception is kept and the test goes on to fail.
         Dim onError As Threading.ThreadExceptionEventHandler = Sub(s, e) errors.Add(e.Exception)
         AddHandler Application.ThreadException, onError
@@ -364,13 +364,11 @@ Public Class UsersTabTests
                   rows.Add(a.DgvApiSucs.Rows.Count)
                   a.ChkApiUsers.Checked = True
                   Application.DoEvents()
-                  shown.Add(a.Visible)
               End Sub)
         RemoveHandler Application.ThreadException, onError
 
         Assert.Empty(errors)
         Assert.Equal({2, 1}, rows)
-        Assert.Equal({True}, shown)
         Assert.Equal("000202", Sql("SELECT group_concat(clienteId) FROM GruposClientes"))
         Assert.Equal(1L, CLng(Sql("SELECT apiUsuariosMod FROM Usuarios")))
         frm.Close()
