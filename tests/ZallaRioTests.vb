@@ -15,8 +15,25 @@ Public Class ZallaRioTests
         Return Call_(api.POSTClient("{""numeroCliente"":""" & cve & """,""nombre"":""" & nombre & " SA"",""nombreComercial"":""" & nombre & """,""rfc"":""RFC" & cve & """,""zona"":""01"",""oficina"":""02"",""certificados"":0,""certificadosURL"":"""",""recompensas"":0,""recompensasURL"":"""",""facturacion"":0,""facturacionURL"":"""",""ordenesWeb"":0,""ordenesWebURL"":"""",""reportes"":1,""reportesURL"":""https://r/" & cve & """}", "127.0.0.1", "g", "/api/clients", "1", "tester", "POST"))
     End Function
 
-    Private Function PostUser(user As String, cve As String, Optional status As Integer = 1) As JObject
-        Return Call_(api.PostUserApi("{""username"":""" & user & """,""name"":""Ana"",""email"":""ana@x.test"",""role"":""users"",""roleId"":2,""cliente_cve"":""" & cve & """,""status"":" & status & ",""apiUsers"":0}", "127.0.0.1", "g", "/api/users", "1", "tester", "POST"))
+    Private Function PostUser(user As String, cve As String, Optional status As Integer = 1, Optional password As String = Nothing) As JObject
+        Dim pass As String = If(password Is Nothing, "", ",""password"":""" & Compressed(password) & """")
+        Return Call_(api.PostUserApi("{""username"":""" & user & """,""name"":""Ana"",""email"":""ana@x.test"",""role"":""users"",""roleId"":2,""cliente_cve"":""" & cve & """,""status"":" & status & ",""apiUsers"":0" & pass & "}", "127.0.0.1", "g", "/api/users", "1", "tester", "POST"))
+    End Function
+
+    ''' <summary>
+    ''' A password as the API sends it: compressed and in Base64.
+    ''' </summary>
+    Private Function Compressed(password As String) As String
+        Dim gz As New MemoryStream()
+        Using z As New IO.Compression.GZipStream(gz, IO.Compression.CompressionMode.Compress)
+            Dim b = Text.Encoding.UTF8.GetBytes(password)
+            z.Write(b, 0, b.Length)
+        End Using
+        Return Convert.ToBase64String(gz.ToArray())
+    End Function
+
+    Private Function StoredHash(user As String) As String
+        Return CStr(Sql("SELECT password FROM Usuarios WHERE usuario = '" & user & "'"))
     End Function
 
     Private Function KardexRows() As Long
@@ -86,9 +103,22 @@ Public Class ZallaRioTests
         Dim r = PostUser("ana", "000101")
         Assert.Equal("201", r("status").ToString)
         Assert.Equal("ana", r("users")(0)("username").ToString)
+        Assert.True(SimpleHash.VerifyHash("000101", "SHA256", StoredHash("ana")))
         r = PostUser("ana", "000101")
         Assert.Equal("303", r("status").ToString)
         Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM Usuarios")))
+    End Sub
+
+    <Fact>
+    Public Sub PostUserApi_stores_the_given_password_and_neither_answers_nor_logs_it()
+        TestEnv.Fresh()
+        Dim r = PostUser("ana", "000101", password:="Inicial#1")
+        Assert.Equal("201", r("status").ToString)
+        Assert.True(SimpleHash.VerifyHash("Inicial#1", "SHA256", StoredHash("ana")))
+        Assert.Null(r("users")(0)("password"))
+        Dim detail As String = CStr(SqliteScalar("SELECT detalle FROM kardex"))
+        Assert.Contains("""password"":""***""", detail)
+        Assert.DoesNotContain(Compressed("Inicial#1"), detail)
     End Sub
 
     <Fact>
@@ -110,17 +140,25 @@ Public Class ZallaRioTests
     Public Sub PatchUserApi_changes_fields_and_takes_a_compressed_password()
         TestEnv.Fresh()
         PostUser("ana", "000101")
-        Dim gz As New MemoryStream()
-        Using z As New IO.Compression.GZipStream(gz, IO.Compression.CompressionMode.Compress)
-            Dim b = Text.Encoding.UTF8.GetBytes("Nueva#1")
-            z.Write(b, 0, b.Length)
-        End Using
-        Dim pass As String = Convert.ToBase64String(gz.ToArray())
-        Dim r = Call_(api.PatchUserApi("ana", "{""name"":""Ana Maria"",""minutesRange"":30,""password"":""" & pass & """}", "127.0.0.1", "g", "/api/users/ana", "1", "tester", "PATCH"))
+        Dim r = Call_(api.PatchUserApi("ana", "{""name"":""Ana Maria"",""minutesRange"":30,""password"":""" & Compressed("Nueva#1") & """}", "127.0.0.1", "g", "/api/users/ana", "1", "tester", "PATCH"))
         Assert.Equal("200", r("status").ToString)
         Assert.Equal("Ana Maria", r("users")(0)("name").ToString)
         Assert.Equal(30, CInt(r("users")(0)("minutesRange")))
-        Assert.True(SimpleHash.VerifyHash("Nueva#1", "sha256", CStr(Sql("SELECT password FROM Usuarios WHERE usuario = 'ana'"))))
+        Assert.Null(r("users")(0)("password"))
+        Assert.True(SimpleHash.VerifyHash("Nueva#1", "sha256", StoredHash("ana")))
+        Assert.DoesNotContain(Compressed("Nueva#1"), CStr(SqliteScalar("SELECT detalle FROM kardex ORDER BY id DESC LIMIT 1")))
+    End Sub
+
+    <Fact>
+    Public Sub PatchUserApi_changes_the_user_of_the_uri_whatever_id_the_body_names()
+        TestEnv.Fresh()
+        PostUser("ana", "000101")
+        PostUser("beto", "000102")
+        Dim betoId As Integer = CInt(Sql("SELECT id FROM Usuarios WHERE usuario = 'beto'"))
+        Dim r = Call_(api.PatchUserApi("ana", "{""userId"":" & betoId & ",""name"":""Ana Maria""}", "127.0.0.1", "g", "/api/users/ana", "1", "tester", "PATCH"))
+        Assert.Equal("200", r("status").ToString)
+        Assert.Equal("Ana Maria", CStr(Sql("SELECT nombre FROM Usuarios WHERE usuario = 'ana'")))
+        Assert.Equal("Ana", CStr(Sql("SELECT nombre FROM Usuarios WHERE usuario = 'beto'")))
     End Sub
 
     <Fact>
@@ -130,7 +168,8 @@ Public Class ZallaRioTests
         Dim r = Call_(api.PatchUserIos("ana", "{""email"":""nueva@x.test"",""password"":""Clave#2""}", "127.0.0.1", "g", "/api/ios/ana", "1", "tester", "PATCH"))
         Assert.Equal("200", r("status").ToString)
         Assert.Equal("nueva@x.test", r("users")(0)("email").ToString)
-        Assert.True(SimpleHash.VerifyHash("Clave#2", "SHA256", CStr(Sql("SELECT password FROM Usuarios WHERE usuario = 'ana'"))))
+        Assert.True(SimpleHash.VerifyHash("Clave#2", "SHA256", StoredHash("ana")))
+        Assert.DoesNotContain("Clave#2", CStr(SqliteScalar("SELECT detalle FROM kardex ORDER BY id DESC LIMIT 1")))
     End Sub
 
     <Fact>

@@ -381,7 +381,8 @@ Partial Public Class FrmMain
     End Function
 
     ''' <summary>
-    ''' A new user's first password, hashed as the library's PostUserApi does: its client key.
+    ''' A new user's first password, hashed as the library's PostUserApi does for a body without
+    ''' one: its client key.
     ''' </summary>
     Function NewUserPasswordHash() As String
         Return SimpleHash.ComputeHash(SelectedUserClientCve(), "SHA256", Nothing)

@@ -82,6 +82,13 @@ Public Class Userdata
     Public Property apiUsers As Integer = -5
     Public Property apiGroupId As Integer = -5
 
+    ''' <summary>
+    ''' The password is read from a request's body and never written to a response.
+    ''' </summary>
+    Public Function ShouldSerializepassword() As Boolean
+        Return False
+    End Function
+
 End Class
 
 Public Class ServicesResponse

@@ -135,7 +135,7 @@ Public Class Manager
         response = PatchUserDataIos(user, body)
 
         'Escribe en Kardex
-        AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Usuario: " & user & " - Body: " & body)
+        AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Usuario: " & user & " - Body: " & HidePassword(body))
 
         obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
         Return obj
@@ -203,7 +203,7 @@ Public Class Manager
         response = InsertNewUserApi(body)
 
         'Escribe en Kardex
-        AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Cliente: " & mGC & " - Body: " & body)
+        AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Cliente: " & mGC & " - Body: " & HidePassword(body))
 
         obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
         Return obj
@@ -225,7 +225,7 @@ Public Class Manager
         response = PatchUserDataApi(user, body)
 
         'Escribe en Kardex
-        AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Usuario: " & user & " - Body: " & body)
+        AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Usuario: " & user & " - Body: " & HidePassword(body))
 
         obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
         Return obj
@@ -997,7 +997,11 @@ facturacionURL = @facturacionURL, ordenesWeb = @ordenesWeb, ordenesWebURL = @ord
             NewRole = postdata.role
             Dim NewRoleId As Integer = postdata.roleId
             Dim NewStatus As Boolean = If(postdata.status <> 0, True, False)
-            NewPass = postdata.cliente_cve
+            If (postdata.password = Nothing) Then
+                NewPass = postdata.cliente_cve
+            Else
+                NewPass = Decompress(postdata.password)
+            End If
             mIp_Address = mIp
             Dim flApiUsers As Boolean = If(postdata.apiUsers <> 0, True, False)
 
@@ -1162,8 +1166,8 @@ SELECT 0"
                 mDllStatus = "404"
             End If
 
-            objData.count = 1
-            arrUsers.Add(users)
+            If (dtUsuarios.Rows.Count > 0) Then arrUsers.Add(users)
+            objData.count = arrUsers.Count
             objData.msg = mDllMsg
 
             objData.status = mDllStatus
@@ -1244,13 +1248,14 @@ SELECT 0"
                 Dim sNewUsMinsRng As Integer
                 Dim sNewApiUsers As Integer
 
+                'El UPDATE es siempre el del usuario de la uri, traiga el body el id que traiga
                 If (NewUserId = -5) Then
                     sNewUserId = dtUsuarios.Rows(0)("id")
                 Else
                     If (NewUserId = dtUsuarios.Rows(0)("id")) Then
                         sNewUserId = dtUsuarios.Rows(0)("id")
                     Else
-                        sNewUserId = NewUserId
+                        sNewUserId = dtUsuarios.Rows(0)("id")
                     End If
                 End If
 

@@ -125,6 +125,13 @@ CREATE TABLE IF NOT EXISTS kardex (id INTEGER PRIMARY KEY AUTOINCREMENT, fecha D
     End Sub
 
     ''' <summary>
+    ''' A request body as the Kardex keeps it: the value of its password, if it has one, hidden.
+    ''' </summary>
+    Public Function HidePassword(body As String) As String
+        Return RegularExpressions.Regex.Replace(If(body, ""), """password""\s*:\s*""(?:[^""\\]|\\.)*""", """password"":""***""", RegularExpressions.RegexOptions.IgnoreCase)
+    End Function
+
+    ''' <summary>
     ''' One Kardex entry per API call, in the SQLite file that the admin tool's viewer reads.
     ''' </summary>
     Public Sub AddToCardex(uri As String, method As String, status As String, msg As String, userid As String, username As String, detail As String)
@@ -195,7 +202,7 @@ CREATE TABLE IF NOT EXISTS kardex (id INTEGER PRIMARY KEY AUTOINCREMENT, fecha D
     End Function
 
     ''' <summary>
-    ''' Text sent compressed and in Base64, such as the password PatchUserDataApi receives.
+    ''' Text sent compressed and in Base64, such as the password PostUserApi and PatchUserDataApi receive.
     ''' </summary>
     Public Function Decompress(strBase64 As String) As String
         Return DecompressString(Convert.FromBase64String(strBase64))
