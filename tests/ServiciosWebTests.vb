@@ -90,7 +90,8 @@ Public Class ServiciosWebTests
         Dim frm As FrmMain = Nothing
         WithDialogs(Of Form)(Sub() frm = OpenMain())
         ShowHiddenTabs(frm, frm.TbJWT)
-        frm.BtnDefaultJWT.PerformClick()
+        ' The defaults name no server the users can be read from yet: Getusers says so.
+        WithDialogs(Of Form)(Sub() frm.BtnDefaultJWT.PerformClick())
         Dim jwt = JObject.Parse(File.ReadAllText(mStrJWTParametersFile))
         Assert.Equal(128, jwt("JWT_SECRET_KEY").ToString.Length)
         Assert.Equal(5, CInt(jwt("JWT_EXPIRE_MINUTES")))

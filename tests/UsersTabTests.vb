@@ -94,6 +94,39 @@ Public Class UsersTabTests
     End Sub
 
     <Fact>
+    Public Sub New_with_a_client_that_has_no_trade_name_leaves_the_name_empty()
+        TestEnv.Fresh()
+        ' A servicios table that, unlike the one the program creates, lets the trade name be NULL.
+        Sql("DROP TABLE servicios")
+        Sql("CREATE TABLE servicios (id INT IDENTITY(1,1) PRIMARY KEY, cliente_cve NVARCHAR(20) NOT NULL, nombre NVARCHAR(200), nombreComercial NVARCHAR(200), rfc NVARCHAR(20), reportesURL NVARCHAR(300))")
+        Sql("INSERT INTO servicios (cliente_cve, nombre, nombreComercial, rfc, reportesURL) VALUES ('000101', 'Tienda Uno SA', NULL, '', '')")
+        Dim frm = OpenMain()
+
+        frm.BtnUsersAddNew.PerformClick()
+        frm.CboUserClients.SelectedIndex = 1
+
+        Assert.Equal("000101 - ", frm.CboUserClients.Text)
+        Assert.Equal("", frm.TxbUserName.Text)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub The_minutes_box_takes_a_key_after_pasted_text()
+        TestEnv.Fresh()
+        Sql("INSERT INTO Usuarios (usuario, rol, soloDatosHoy, usarRangoMinutos, rangoMinutos) VALUES ('ana', 'users', 1, 1, 90)")
+        Dim frm = OpenMain()
+        PickRow(frm, "ana")
+
+        For Each pasted In {"abc", "99999999999"}
+            frm.TxbMinutes.Text = pasted
+            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.TxbMinutes, {New KeyPressEventArgs("1"c)})
+        Next
+
+        Assert.Equal("1440", frm.TxbMinutes.Text)
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub Clear_empties_and_locks_the_group_with_the_buttons_as_after_load()
         TestEnv.Fresh()
         SeedClients()

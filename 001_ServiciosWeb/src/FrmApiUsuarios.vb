@@ -297,7 +297,7 @@ END;"
             End Using
             FillDGV()
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -332,8 +332,8 @@ END;"
     End Sub
 
     Private Sub DgvApiSucs_RowEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DgvApiSucs.RowEnter
-        bolChk = False
         If Me.DgvApiSucs.SelectedRows.Count = 0 Then Exit Sub
+        bolChk = False
         If e.RowIndex < 0 Then
             ClearData()
             Exit Sub

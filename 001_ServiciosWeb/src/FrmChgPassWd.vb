@@ -28,10 +28,10 @@ Public Class FrmChgPassWd
                 ErrorProvider1.SetError(txbRetypePass, "Contraseñas no coinciden!!")
                 Exit Sub
             End If
-            ' On a wrong old password the fields keep their text and the form stays open for
-            ' another try.
+            ' On a wrong old password, or a failed update, the fields keep their text and the form
+            ' stays open for another try.
             If CheckUserPass(strUser, txbOldPass.Text) = True Then
-                SavePassword(strUser, txbNewPass.Text)
+                If Not SavePassword(strUser, txbNewPass.Text) Then Exit Sub
                 txbRetypePass.Clear()
                 txbNewPass.Clear()
                 txbOldPass.Clear()
@@ -58,28 +58,31 @@ Public Class FrmChgPassWd
         End If
     End Sub
 
-    Sub SavePassword(ByVal strUser As String, ByVal strPass As String)
+    Function SavePassword(ByVal strUser As String, ByVal strPass As String) As Boolean
         Dim Objcmd As New SqlCommand
         Try
 
             Dim consql As String
-            Dim DBSvcCon As New SqlConnection With {
+            Using DBSvcCon As New SqlConnection With {
                 .ConnectionString = mStrBDSvcConn
             }
-            DBSvcCon.Open()
-            Objcmd.Connection = DBSvcCon
-            consql = "UPDATE usuarios SET password = @password WHERE lower(usuario) = @usuario;"
-            Objcmd.CommandText = consql
-            Objcmd.Parameters.Add("@password", SqlDbType.Char).Value = PrepSQLString(SimpleHash.ComputeHash(strPass, "SHA256", Nothing))
-            ' Both sides are lowercased, so the user name matches whatever its case.
-            Objcmd.Parameters.AddWithValue("@usuario", strUser.ToLower)
-            Objcmd.ExecuteNonQuery()
-            DBSvcCon.Close()
+                DBSvcCon.Open()
+                Objcmd.Connection = DBSvcCon
+                consql = "UPDATE usuarios SET password = @password WHERE lower(usuario) = @usuario;"
+                Objcmd.CommandText = consql
+                Objcmd.Parameters.Add("@password", SqlDbType.Char).Value = PrepSQLString(SimpleHash.ComputeHash(strPass, "SHA256", Nothing))
+                ' Both sides are lowercased, so the user name matches whatever its case.
+                Objcmd.Parameters.AddWithValue("@usuario", strUser.ToLower)
+                Objcmd.ExecuteNonQuery()
+                DBSvcCon.Close()
+            End Using
             MsgBox("Contraseña modificada con exito.")
+            Return True
         Catch ex As Exception
             MsgBox(ex.Message)
+            Return False
         End Try
-    End Sub
+    End Function
 
     Private Sub BtnChgPass_Click(sender As Object, e As EventArgs) Handles BtnChgPass.Click
         ' The user name comes from the read-only box filled at load.

@@ -68,19 +68,19 @@ Public Class FrmData
     Private Sub TxbF1_TextChanged(sender As Object, e As EventArgs) Handles TxbF1.TextChanged
         ' Clearing the box leaves "like '%%'" in place rather than dropping the clause; only filt5
         ' is ever reset to empty.
-        filt1 = "cliente like '%" & TxbF1.Text.Trim & "%'"
+        filt1 = "cliente like '%" & TxbF1.Text.Trim.Replace("'", "''") & "%'"
         Filter()
     End Sub
     Private Sub TxbF2_TextChanged(sender As Object, e As EventArgs) Handles TxbF2.TextChanged
-        filt2 = "sucursal like '%" & TxbF2.Text.Trim & "%'"
+        filt2 = "sucursal like '%" & TxbF2.Text.Trim.Replace("'", "''") & "%'"
         Filter()
     End Sub
     Private Sub TxbF3_TextChanged(sender As Object, e As EventArgs) Handles TxbF3.TextChanged
-        filt3 = "nombreComercial like '%" & TxbF3.Text.Trim & "%'"
+        filt3 = "nombreComercial like '%" & TxbF3.Text.Trim.Replace("'", "''") & "%'"
         Filter()
     End Sub
     Private Sub TxbF4_TextChanged(sender As Object, e As EventArgs) Handles TxbF4.TextChanged
-        filt4 = "descripcion like '%" & TxbF4.Text.Trim & "%'"
+        filt4 = "descripcion like '%" & TxbF4.Text.Trim.Replace("'", "''") & "%'"
         Filter()
     End Sub
     Private Sub DtpF5_ValueChanged(sender As Object, e As EventArgs) Handles DtpF5.ValueChanged
@@ -90,7 +90,7 @@ Public Class FrmData
         Filter()
     End Sub
     Private Sub TxbF6_TextChanged(sender As Object, e As EventArgs) Handles TxbF6.TextChanged
-        filt6 = "sistema like '%" & TxbF6.Text.Trim & "%'"
+        filt6 = "sistema like '%" & TxbF6.Text.Trim.Replace("'", "''") & "%'"
         Filter()
     End Sub
     Private Sub btnDtpClear_Click(sender As Object, e As EventArgs) Handles btnDtpClear.Click
@@ -402,7 +402,9 @@ Public Class FrmData
             dtStats.AcceptChanges()
             DGVStats.ClearSelection()
             BtnDel.Enabled = False
+            DeleteSucData = True
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Function
 

@@ -135,13 +135,15 @@ Partial Public Class FrmMain
                             dgvFormat(DgvUsers)
                         End Using
                     Catch ex As Exception
+                        MsgBox(ex.Message)
                     End Try
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
-        ' This is set outside the Try blocks, so after a swallowed error it shows the count of
-        ' whatever the grid still holds.
+        ' This is set outside the Try blocks, so after an error (shown above) it counts whatever
+        ' the grid still holds.
         LblCountR.Text = DgvUsers.Rows.Count
     End Sub
 
@@ -198,7 +200,7 @@ Partial Public Class FrmMain
                 Call adapter0.Fill(dtCli)
             End Using
 
-            dtClients = Trim_Datatable(dtClients)
+            dtCli = Trim_Datatable(dtCli)
             DGVCli.DataSource = Nothing
             dgvFormat(DGVCli)
             DGVCli.DataSource = dtCli
@@ -290,9 +292,11 @@ Partial Public Class FrmMain
                         dgvFormat(DgvUsersSw)
                     End Using
                 Catch ex As Exception
+                    MsgBox(ex.Message)
                 End Try
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -316,6 +320,7 @@ Partial Public Class FrmMain
                 FillCboGrupos()
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -345,12 +350,12 @@ Partial Public Class FrmMain
             Dim xmlFileContent As XmlDocument = New XmlDocument()
             xmlFileContent.Load(strFPath)
             If (xmlFileContent Is Nothing) Then Return
-            xmlFileContent.GetElementsByTagName("appSettings")(0).Attributes(KeyToSet).Value = Value
             Dim doc As XmlNode = xmlFileContent.SelectSingleNode("//appSettings")
             If (Not doc Is Nothing) Then
+                ' Each key is an <add key="..." value="..."/> element of appSettings.
                 For Each node As XmlNode In doc
-                    If (node.InnerText(0).ToString = KeyToSet) Then
-                        node.Attributes(KeyToSet).Value = Value
+                    If (TypeOf node Is XmlElement AndAlso CType(node, XmlElement).GetAttribute("key") = KeyToSet) Then
+                        CType(node, XmlElement).SetAttribute("value", Value)
                     End If
                 Next
                 xmlFileContent.Save(strFPath)
@@ -402,6 +407,7 @@ Partial Public Class FrmMain
                 ' Nothing.
                 GetAPIFolder = strP
             End If
+            fdlg.Dispose()
             If bHid Then
                 bHid = False
                 rKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Advanced", True)

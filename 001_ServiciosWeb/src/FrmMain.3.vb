@@ -66,7 +66,7 @@ Partial Public Class FrmMain
             Try
                 ' This block runs even when the JSON write above failed. The flags can then be
                 ' saved to SQLite while the file keeps its old contents.
-                Dim conn As SQLiteConnection
+                Dim conn As SQLiteConnection = Nothing
 
                 '' Guarda los parametros en SQLite ===============================================
                 Try
@@ -91,6 +91,9 @@ Partial Public Class FrmMain
                     conn.Close()
                 Catch ex As Exception
                     MsgBox(ex.Message)
+                Finally
+                    ' Closes the file after a failed update too.
+                    If conn IsNot Nothing Then conn.Close()
                 End Try
 
 
@@ -123,8 +126,7 @@ Partial Public Class FrmMain
             JWT_SQLSVC_SERVER = TxbSQLSvcServer.Text
             JWT_WEBAPI_SERVER_URI = TxbWebApiSvrUri.Text
 
-            ' If any call throws, the keys after it are skipped and the user is not told, because
-            ' the catch below is empty.
+            ' Each call shows its own error, so a key that fails does not skip the keys after it.
             SetWebConfigValue("JWT_SQLITE_PASSWORD", JWT_SQLITE_PASSWORD)
             SetWebConfigValue("JWT_AUDIENCE_TOKEN", JWT_AUDIENCE_TOKEN)
             SetWebConfigValue("JWT_EXPIRE_MINUTES", JWT_EXPIRE_MINUTES)
@@ -136,7 +138,7 @@ Partial Public Class FrmMain
             SetWebConfigValue("JWT_WEBAPI_SERVER_URI", JWT_WEBAPI_SERVER_URI)
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 

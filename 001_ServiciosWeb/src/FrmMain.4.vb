@@ -155,18 +155,19 @@ Partial Public Class FrmMain
 
         Try
 
-            Dim strConn As New SQLiteConnection With {.ConnectionString = Vars.strSQLiteConnString}
-            strConn.Open()
-            objCmd.Connection = strConn
-            ' The stored value is the CheckState number (Unchecked 0, Checked 1, Indeterminate 2).
-            ' This handler has no bolR guard, so setting Checked during ReadJWTSQLiteCfg also
-            ' writes the row whenever the value changes.
-            Dim strSql As String = "UPDATE params Set swagAuth = @bol WHERE id = 1;"
-            objCmd.CommandText = strSql
-            objCmd.Parameters.Add("@bol", DbType.Int32)
-            objCmd.Parameters("@bol").Value = ChkAccessControl.CheckState
-            objCmd.ExecuteNonQuery()
-            strConn.Close()
+            Using strConn As New SQLiteConnection With {.ConnectionString = Vars.strSQLiteConnString}
+                strConn.Open()
+                objCmd.Connection = strConn
+                ' The stored value is the CheckState number (Unchecked 0, Checked 1, Indeterminate 2).
+                ' This handler has no bolR guard, so setting Checked during ReadJWTSQLiteCfg also
+                ' writes the row whenever the value changes.
+                Dim strSql As String = "UPDATE params Set swagAuth = @bol WHERE id = 1;"
+                objCmd.CommandText = strSql
+                objCmd.Parameters.Add("@bol", DbType.Int32)
+                objCmd.Parameters("@bol").Value = ChkAccessControl.CheckState
+                objCmd.ExecuteNonQuery()
+                strConn.Close()
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -381,15 +382,16 @@ Partial Public Class FrmMain
         If bolR = True Then
             Try
 
-                Dim strConn As New SQLiteConnection With {.ConnectionString = Vars.strSQLiteConnString}
-                strConn.Open()
-                objCmd.Connection = strConn
-                Dim strSql As String = "UPDATE params Set swagModel = @bol WHERE id = 1;"
-                objCmd.CommandText = strSql
-                objCmd.Parameters.Add("@bol", DbType.Int32)
-                objCmd.Parameters("@bol").Value = VarsSubsFunc.mIntSwagModel
-                objCmd.ExecuteNonQuery()
-                strConn.Close()
+                Using strConn As New SQLiteConnection With {.ConnectionString = Vars.strSQLiteConnString}
+                    strConn.Open()
+                    objCmd.Connection = strConn
+                    Dim strSql As String = "UPDATE params Set swagModel = @bol WHERE id = 1;"
+                    objCmd.CommandText = strSql
+                    objCmd.Parameters.Add("@bol", DbType.Int32)
+                    objCmd.Parameters("@bol").Value = VarsSubsFunc.mIntSwagModel
+                    objCmd.ExecuteNonQuery()
+                    strConn.Close()
+                End Using
 
             Catch ex As Exception
                 MsgBox(ex.Message)
@@ -519,7 +521,7 @@ Partial Public Class FrmMain
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -538,7 +540,8 @@ Partial Public Class FrmMain
         If bolCbo = True Then
             If TxbUserName.Text = "" Then
                 If CboUserClients.Text <> "" Then
-                    TxbUserName.Text = CboUserClients.SelectedValue
+                    ' A client with no trade name (NULL) gives an empty name.
+                    TxbUserName.Text = Convert.ToString(CboUserClients.SelectedValue)
                 Else
                     TxbUserName.Clear()
                 End If

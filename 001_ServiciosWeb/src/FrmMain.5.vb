@@ -21,8 +21,9 @@ Partial Public Class FrmMain
     End Sub
     Private Sub BtnSucAdicionales_Click(sender As Object, e As EventArgs) Handles BtnSucAdicionales.Click
 
+        ' Only a user with an id (a picked one) has additional branches.
+        If Not IsNumeric(TxbUserID.Text) Then Exit Sub
         Vars.mUsername = TxbUserName.Text
-        ' CInt throws when the ID box is empty or not numeric.
         Vars.mUserId = CInt(TxbUserID.Text)
 
         Dim Frm As New FrmSucAdicionales
@@ -65,7 +66,7 @@ Partial Public Class FrmMain
             LblSucAd.Text = "G:" & totGrupos & "  S:" & totSuc & "  SU:" & sumSu
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -94,13 +95,14 @@ Partial Public Class FrmMain
             e.Handled = True
         End If
 
-        If Not String.IsNullOrEmpty(TxbMinutes.Text) Then
+        ' Pasted text may be no number at all, or one too long for an Integer.
+        If IsNumeric(TxbMinutes.Text) Then
             ' Keeps the value between 0 and 1440 minutes, one full day.
-            If CInt(TxbMinutes.Text) > 1440 Then
+            If CDbl(TxbMinutes.Text) > 1440 Then
                 TxbMinutes.Text = CStr(1440)
             End If
 
-            If CInt(TxbMinutes.Text) < 0 Then
+            If CDbl(TxbMinutes.Text) < 0 Then
                 TxbMinutes.Text = CStr(0)
             End If
         End If
@@ -108,6 +110,7 @@ Partial Public Class FrmMain
     End Sub
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles BtnApiUsers.Click
 
+        If Not IsNumeric(TxbUserID.Text) Then Exit Sub
         Vars.mUsername = TxbUserName.Text
         Vars.mUserId = CInt(TxbUserID.Text)
         ' These shared values are set before the group check, so they change even when the dialog
@@ -119,9 +122,9 @@ Partial Public Class FrmMain
         End If
 
         Vars.mGrupoId = CInt(CboGpos.SelectedValue)
-        ' Relies on the "id - Descripcion" display text, e.g. "5 - Norte" gives "Norte". A
-        ' description that itself contains "-" keeps only the part before its first dash.
-        Vars.mGrupoDescripcion = CboGpos.Text.Split("-"c)(1).Trim
+        ' Relies on the "id - Descripcion" display text, e.g. "5 - Norte-Sur" gives "Norte-Sur":
+        ' only the first dash splits.
+        Vars.mGrupoDescripcion = CboGpos.Text.Split({"-"c}, 2)(1).Trim
 
         Dim Frm As New FrmApiUsuarios
         Frm.ShowDialog()

@@ -31,8 +31,8 @@ Public Class FrmTokens
     Public Sub GetTokens()
         Dim datTab As New DataTable
         Try
-            ' With no database file the grid stays empty and no message is shown; errors during
-            ' the load are swallowed as well.
+            ' With no database file the grid stays empty and no message is shown; an error during
+            ' the load is shown.
             If System.IO.File.Exists(VarsSubsFunc.mStrSQLiteDataDBFile) Then
                 Try
                     Dim SQLStr As String = "SELECT * from tokens ORDER By id ASC;"
@@ -99,18 +99,19 @@ Public Class FrmTokens
                             ChkAll.Checked = False
                             bsData.Filter = Nothing
                         Else
-                            ' CheckState converts to its number: Checked gives "status = 1",
-                            ' Unchecked gives "status = 0".
-                            bsData.Filter = "status = " & ChkAll.CheckState & " AND userid = " & str
+                            ' As ChkAll_CheckedChanged builds it: checked, the user's active tokens;
+                            ' unchecked, all of the user's tokens.
+                            bsData.Filter = If(ChkAll.Checked, "status = 1 AND ", "") & "userid = " & str
                         End If
 
                     End Using
                 Catch ex As Exception
+                    MsgBox(ex.Message)
                 End Try
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
