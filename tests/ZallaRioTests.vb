@@ -32,8 +32,8 @@ Public Class ZallaRioTests
         Return Convert.ToBase64String(gz.ToArray())
     End Function
 
-    Private Function StoredHash(user As String) As String
-        Return CStr(Sql("SELECT password FROM Usuarios WHERE usuario = '" & user & "'"))
+    Private Function StoredHashOfAna() As String
+        Return CStr(Sql("SELECT password FROM Usuarios WHERE usuario = 'ana'"))
     End Function
 
     Private Function KardexRows() As Long
@@ -103,7 +103,7 @@ Public Class ZallaRioTests
         Dim r = PostUser("ana", "000101")
         Assert.Equal("201", r("status").ToString)
         Assert.Equal("ana", r("users")(0)("username").ToString)
-        Assert.True(SimpleHash.VerifyHash("000101", "SHA256", StoredHash("ana")))
+        Assert.True(SimpleHash.VerifyHash("000101", "SHA256", StoredHashOfAna()))
         r = PostUser("ana", "000101")
         Assert.Equal("303", r("status").ToString)
         Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM Usuarios")))
@@ -114,7 +114,7 @@ Public Class ZallaRioTests
         TestEnv.Fresh()
         Dim r = PostUser("ana", "000101", password:="Inicial#1")
         Assert.Equal("201", r("status").ToString)
-        Assert.True(SimpleHash.VerifyHash("Inicial#1", "SHA256", StoredHash("ana")))
+        Assert.True(SimpleHash.VerifyHash("Inicial#1", "SHA256", StoredHashOfAna()))
         Assert.Null(r("users")(0)("password"))
         Dim detail As String = CStr(SqliteScalar("SELECT detalle FROM kardex"))
         Assert.Contains("""password"":""***""", detail)
@@ -145,7 +145,7 @@ Public Class ZallaRioTests
         Assert.Equal("Ana Maria", r("users")(0)("name").ToString)
         Assert.Equal(30, CInt(r("users")(0)("minutesRange")))
         Assert.Null(r("users")(0)("password"))
-        Assert.True(SimpleHash.VerifyHash("Nueva#1", "sha256", StoredHash("ana")))
+        Assert.True(SimpleHash.VerifyHash("Nueva#1", "sha256", StoredHashOfAna()))
         Assert.DoesNotContain(Compressed("Nueva#1"), CStr(SqliteScalar("SELECT detalle FROM kardex ORDER BY id DESC LIMIT 1")))
     End Sub
 
@@ -168,7 +168,7 @@ Public Class ZallaRioTests
         Dim r = Call_(api.PatchUserIos("ana", "{""email"":""nueva@x.test"",""password"":""Clave#2""}", "127.0.0.1", "g", "/api/ios/ana", "1", "tester", "PATCH"))
         Assert.Equal("200", r("status").ToString)
         Assert.Equal("nueva@x.test", r("users")(0)("email").ToString)
-        Assert.True(SimpleHash.VerifyHash("Clave#2", "SHA256", StoredHash("ana")))
+        Assert.True(SimpleHash.VerifyHash("Clave#2", "SHA256", StoredHashOfAna()))
         Assert.DoesNotContain("Clave#2", CStr(SqliteScalar("SELECT detalle FROM kardex ORDER BY id DESC LIMIT 1")))
     End Sub
 
