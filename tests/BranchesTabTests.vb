@@ -172,7 +172,7 @@ Public Class BranchesTabTests
     Public Sub BtnInfo_shows_with_the_hidden_tabs_and_opens_FrmData()
         Dim frm = OpenSuc()
         Assert.False(frm.btnInfo.Visible)
-        ClickOn(frm.Label12) : ClickOn(frm.Label12) : ClickOn(frm.Label12)
+        ClickOn(frm.LblPath) : ClickOn(frm.LblPath) : ClickOn(frm.LblPath)
         frm.Swagger_Tabs.SelectedTab = frm.TbSuc
         Dim counts As New List(Of String)
         WithDialogs(Of FrmData)(Sub() frm.btnInfo.PerformClick(),
@@ -191,7 +191,7 @@ Public Class BranchesTabTests
     <Fact>
     Public Sub FrmData_shows_a_rows_data_and_deletes_it()
         Dim frm = OpenSuc()
-        ClickOn(frm.Label12) : ClickOn(frm.Label12) : ClickOn(frm.Label12)
+        ClickOn(frm.LblPath) : ClickOn(frm.LblPath) : ClickOn(frm.LblPath)
         frm.Swagger_Tabs.SelectedTab = frm.TbSuc
         Dim json = ""
         WithDialogs(Of FrmData)(Sub() frm.btnInfo.PerformClick(),

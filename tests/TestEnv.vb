@@ -140,9 +140,9 @@ Public Module UiTabs
     ''' The JWT, Swagger and Groups tabs, shown as a user shows them (three label clicks).
     ''' </summary>
     Public Sub ShowHiddenTabs(frm As FrmMain, tab As TabPage)
-        ClickOn(frm.Label12)
-        ClickOn(frm.Label26)
-        ClickOn(frm.Label32)
+        ClickOn(frm.LblPath)
+        ClickOn(frm.LblSQLPolServer)
+        ClickOn(frm.LblSQLLicense)
         frm.Swagger_Tabs.SelectedTab = tab
         Application.DoEvents()
     End Sub

@@ -22,7 +22,7 @@ Public Class UsersTabTests
 
         Assert.Equal("1", frm.TxbUserID.Text)
         Assert.Equal("ana@uno.test", frm.TxbUserName.Text)
-        Assert.Equal("Ana", frm.TxbUserName_2.Text)
+        Assert.Equal("Ana", frm.TxbUserFullName.Text)
         Assert.Equal("ana@mail.test", frm.TxbUserEmail.Text)
         Assert.Equal("mods", frm.CboUserRoles.Text)
         Assert.Equal("4", frm.TxbUserRolId.Text)
@@ -40,7 +40,7 @@ Public Class UsersTabTests
         Assert.Equal("G:2  S:7  SU:2", frm.LblSucAd.Text)
         Assert.True(frm.TxbUserEmail.Enabled)
         For Each b In {frm.BtnSaveUsr, frm.BtnDelUser, frm.BtnUsersClear, frm.BtnResetUserPass, frm.BtnChangeUserPass,
-                       frm.BtnTokensUser, frm.BtnUpdateUser, frm.BtnApiUsers, frm.BtnSucAdicionales}
+                       frm.BtnTokensUser, frm.BtnUserCardex, frm.BtnApiUsers, frm.BtnSucAdicionales}
             Assert.True(b.Enabled, b.Name)
         Next
         frm.Close()
@@ -79,7 +79,7 @@ Public Class UsersTabTests
 
         Assert.Equal("", frm.TxbUserID.Text)
         Assert.Equal("", frm.TxbUserName.Text)
-        Assert.Equal("", frm.TxbUserName_2.Text)
+        Assert.Equal("", frm.TxbUserFullName.Text)
         Assert.True(frm.TxbUserName.Enabled)
         Assert.Equal(3, frm.CboUserClients.Items.Count)
         Assert.True(frm.BtnSaveUsr.Enabled)
@@ -89,7 +89,7 @@ Public Class UsersTabTests
         ' A new user: the chosen client proposes its user name and name.
         frm.CboUserClients.SelectedIndex = 1
         Assert.Equal("000101@empresa.example", frm.TxbUserName.Text)
-        Assert.Equal("Tienda Uno", frm.TxbUserName_2.Text)
+        Assert.Equal("Tienda Uno", frm.TxbUserFullName.Text)
         frm.Close()
     End Sub
 
@@ -145,7 +145,7 @@ Public Class UsersTabTests
         Assert.True(frm.BtnUsersAddNew.Enabled)
         Assert.True(frm.BtnUsersClear.Enabled)
         For Each b In {frm.BtnSaveUsr, frm.BtnDelUser, frm.BtnResetUserPass, frm.BtnChangeUserPass,
-                       frm.BtnTokensUser, frm.BtnUpdateUser, frm.BtnApiUsers, frm.BtnSucAdicionales}
+                       frm.BtnTokensUser, frm.BtnUserCardex, frm.BtnApiUsers, frm.BtnSucAdicionales}
             Assert.False(b.Enabled, b.Name)
         Next
         frm.Close()
@@ -182,7 +182,7 @@ Public Class UsersTabTests
         Dim frm = OpenMain()
         PickRow(frm, "ana")
 
-        frm.TxbUserName_2.Text = "Ana Maria"
+        frm.TxbUserFullName.Text = "Ana Maria"
         frm.TxbUserEmail.Text = "ana@mail.test"
         frm.CboUserRoles.SelectedItem = "admins"
         frm.CboUserClients.SelectedIndex = 2
@@ -198,7 +198,7 @@ Public Class UsersTabTests
                      Sql("SELECT nombre || '|' || email || '|' || rol || '|' || rol_id || '|' || cliente_cve || '|' || estado || '|' || soloDatosHoy || '|' ||
                           usarRangoMinutos || '|' || rangoMinutos || '|' || apiUsuariosMod || '|' || apiGrupoId || '|' || password FROM Usuarios WHERE usuario = 'ana'"))
         Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM Usuarios")))
-        Assert.Equal("Ana Maria", frm.TxbUserName_2.Text)
+        Assert.Equal("Ana Maria", frm.TxbUserFullName.Text)
         frm.Close()
     End Sub
 
@@ -232,7 +232,7 @@ Public Class UsersTabTests
             Assert.True(SimpleHash.VerifyHash("", "SHA256", CStr(SqliteScalar("SELECT password FROM users WHERE username = 'ana'"))))
             Assert.False(frm.BtnChangeUserPass.Enabled)
             Assert.False(frm.BtnApiUsers.Enabled)
-            Assert.False(frm.TxbUserName_2.Enabled)
+            Assert.False(frm.TxbUserFullName.Enabled)
 
             PickRow(frm, "zoe", "username")
             Assert.Equal("zoe@mail.test", frm.TxbUserEmail.Text)
@@ -336,9 +336,9 @@ Public Class UsersTabTests
         PickRow(frm, "ana")
 
         Dim count As String = Nothing
-        WithDialogs(Of FrmValidaciones)(Sub() frm.BtnUpdateUser.PerformClick(), Sub(v) count = v.LblCount.Text)
+        WithDialogs(Of FrmValidaciones)(Sub() frm.BtnUserCardex.PerformClick(), Sub(v) count = v.LblCount.Text)
 
-        Assert.Equal("Cardex", frm.BtnUpdateUser.Text)
+        Assert.Equal("Cardex", frm.BtnUserCardex.Text)
         Assert.Equal("2", count)
         frm.Close()
     End Sub
@@ -349,7 +349,7 @@ Public Class UsersTabTests
         SeedClients()
         Sql("INSERT INTO Usuarios (usuario, rol) VALUES ('ana', 'users')")
         Dim frm = OpenMain()
-        ClickOn(frm.Label12) : ClickOn(frm.Label12) : ClickOn(frm.Label12)
+        ClickOn(frm.LblPath) : ClickOn(frm.LblPath) : ClickOn(frm.LblPath)
         frm.Swagger_Tabs.SelectedTab = frm.TbGrupos
         frm.TxbGroupDescripcion.Text = "Norte"
         frm.BtnGroupAdd.PerformClick()
@@ -364,7 +364,7 @@ Public Class UsersTabTests
                   groupId = a.TxbGrupoId.Text
                   groupDesc = a.TxbGrupoDesc.Text
                   a.CboApiClients.SelectedIndex = 2
-                  a.BtnSucAdicionales.PerformClick()
+                  a.BtnAddClient.PerformClick()
               End Sub)
 
         Assert.Equal("1", userId)
@@ -385,7 +385,7 @@ Public Class UsersTabTests
               Sub(a)
                   For Each i In {1, 2}
                       a.CboApiClients.SelectedIndex = i
-                      a.BtnSucAdicionales.PerformClick()
+                      a.BtnAddClient.PerformClick()
                   Next
                   rows.Add(a.DgvApiSucs.Rows.Count)
                   ' Widened by the user, the description scrolls the grid sideways when picked.
@@ -413,9 +413,9 @@ Public Class UsersTabTests
         WithDialogs(Of FrmApiUsuarios)(Sub() frm.BtnApiUsers.PerformClick(),
               Sub(a)
                   a.CboApiClients.SelectedIndex = 1
-                  a.BtnSucAdicionales.PerformClick()
+                  a.BtnAddClient.PerformClick()
                   a.TxbApiClients.Text = "000202"
-                  a.BtnSucAdicionales.PerformClick()
+                  a.BtnAddClient.PerformClick()
               End Sub)
 
         Assert.Equal("000101,000202", Sql("SELECT group_concat(clienteId) FROM GruposClientes"))
@@ -476,7 +476,7 @@ Public Class UsersTabTests
         frm.BtnUsersAddNew.PerformClick()
         frm.TxbUserName.Text = user
         If client > 0 Then frm.CboUserClients.SelectedIndex = client
-        frm.TxbUserName_2.Text = name
+        frm.TxbUserFullName.Text = name
         frm.CboUserRoles.SelectedItem = role
         frm.BtnSaveUsr.PerformClick()
     End Sub

@@ -26,7 +26,7 @@ Partial Class FrmApiUsuarios
         Me.TxbUserID = New System.Windows.Forms.TextBox()
         Me.BtnDel = New System.Windows.Forms.Button()
         Me.DgvApiSucs = New System.Windows.Forms.DataGridView()
-        Me.BtnSucAdicionales = New System.Windows.Forms.Button()
+        Me.BtnAddClient = New System.Windows.Forms.Button()
         Me.Label25 = New System.Windows.Forms.Label()
         Me.CboApiClients = New System.Windows.Forms.ComboBox()
         Me.Label11 = New System.Windows.Forms.Label()
@@ -75,14 +75,14 @@ Partial Class FrmApiUsuarios
         Me.DgvApiSucs.Size = New System.Drawing.Size(400, 300)
         Me.DgvApiSucs.TabIndex = 71
         '
-        'BtnSucAdicionales
+        'BtnAddClient
         '
-        Me.BtnSucAdicionales.Location = New System.Drawing.Point(356, 385)
-        Me.BtnSucAdicionales.Name = "BtnSucAdicionales"
-        Me.BtnSucAdicionales.Size = New System.Drawing.Size(55, 21)
-        Me.BtnSucAdicionales.TabIndex = 64
-        Me.BtnSucAdicionales.Text = "Añadir"
-        Me.BtnSucAdicionales.UseVisualStyleBackColor = True
+        Me.BtnAddClient.Location = New System.Drawing.Point(356, 385)
+        Me.BtnAddClient.Name = "BtnAddClient"
+        Me.BtnAddClient.Size = New System.Drawing.Size(55, 21)
+        Me.BtnAddClient.TabIndex = 64
+        Me.BtnAddClient.Text = "Añadir"
+        Me.BtnAddClient.UseVisualStyleBackColor = True
         '
         'Label25
         '
@@ -198,7 +198,7 @@ Partial Class FrmApiUsuarios
         Me.Controls.Add(Me.TxbUserID)
         Me.Controls.Add(Me.BtnDel)
         Me.Controls.Add(Me.DgvApiSucs)
-        Me.Controls.Add(Me.BtnSucAdicionales)
+        Me.Controls.Add(Me.BtnAddClient)
         Me.Controls.Add(Me.Label25)
         Me.Controls.Add(Me.CboApiClients)
         Me.Controls.Add(Me.Label11)
@@ -220,7 +220,7 @@ Partial Class FrmApiUsuarios
     Friend WithEvents TxbUserID As TextBox
     Friend WithEvents BtnDel As Button
     Friend WithEvents DgvApiSucs As DataGridView
-    Friend WithEvents BtnSucAdicionales As Button
+    Friend WithEvents BtnAddClient As Button
     Friend WithEvents Label25 As Label
     Friend WithEvents CboApiClients As ComboBox
     Friend WithEvents Label11 As Label

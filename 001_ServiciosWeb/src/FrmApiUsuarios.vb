@@ -170,7 +170,7 @@ Public Class FrmApiUsuarios
         End If
     End Sub
 
-    Private Sub BtnSucAdicionales_Click(sender As Object, e As EventArgs) Handles BtnSucAdicionales.Click
+    Private Sub BtnAddClient_Click(sender As Object, e As EventArgs) Handles BtnAddClient.Click
         SaveMSSQLClient()
     End Sub
 

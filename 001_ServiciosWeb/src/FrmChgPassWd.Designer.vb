@@ -33,7 +33,7 @@ Partial Class FrmChgPassWd
         Me.txbNewPass = New System.Windows.Forms.TextBox()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.txbOldPass = New System.Windows.Forms.TextBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.BtnCancel = New System.Windows.Forms.Button()
         Me.BtnChgPass = New System.Windows.Forms.Button()
         Me.ErrorProvider1 = New System.Windows.Forms.ErrorProvider(Me.components)
         Me.GroupBox2.SuspendLayout()
@@ -135,14 +135,14 @@ Partial Class FrmChgPassWd
         Me.txbOldPass.TabIndex = 1
         Me.txbOldPass.UseSystemPasswordChar = True
         '
-        'Button1
+        'BtnCancel
         '
-        Me.Button1.Location = New System.Drawing.Point(12, 148)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 23)
-        Me.Button1.TabIndex = 1
-        Me.Button1.Text = "Cancelar"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.BtnCancel.Location = New System.Drawing.Point(12, 148)
+        Me.BtnCancel.Name = "BtnCancel"
+        Me.BtnCancel.Size = New System.Drawing.Size(75, 23)
+        Me.BtnCancel.TabIndex = 1
+        Me.BtnCancel.Text = "Cancelar"
+        Me.BtnCancel.UseVisualStyleBackColor = True
         '
         'BtnChgPass
         '
@@ -163,7 +163,7 @@ Partial Class FrmChgPassWd
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(432, 176)
         Me.ControlBox = False
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.BtnCancel)
         Me.Controls.Add(Me.GroupBox2)
         Me.Controls.Add(Me.BtnChgPass)
         Me.Font = New System.Drawing.Font("Consolas", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -192,6 +192,6 @@ Partial Class FrmChgPassWd
     Friend WithEvents txbNewPass As TextBox
     Friend WithEvents Label2 As Label
     Friend WithEvents txbOldPass As TextBox
-    Friend WithEvents Button1 As Button
+    Friend WithEvents BtnCancel As Button
     Friend WithEvents ErrorProvider1 As ErrorProvider
 End Class

@@ -77,7 +77,7 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub BtnTokens_Click(sender As Object, e As EventArgs) Handles BtnTokensUser.Click
+    Private Sub BtnTokensUser_Click(sender As Object, e As EventArgs) Handles BtnTokensUser.Click
 
         Dim intUserId As Integer
 
@@ -175,7 +175,7 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub TxbRead_Click(sender As Object, e As EventArgs) Handles TxbRead.Click
+    Private Sub BtnRead_Click(sender As Object, e As EventArgs) Handles BtnRead.Click
 
         ReadJWTSQLiteCfg()
 
@@ -354,7 +354,7 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub CboRoles_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboUserRoles.SelectedIndexChanged
+    Private Sub CboUserRoles_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboUserRoles.SelectedIndexChanged
 
         ' Role ids are 1, 2, 3, 4 and 9. Any other text leaves TxbUserRolId unchanged.
         Select Case CboUserRoles.Text
@@ -533,7 +533,7 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub CboClients_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboUserClients.SelectedIndexChanged
+    Private Sub CboUserClients_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboUserClients.SelectedIndexChanged
 
         ' bolCbo is False while the combo is being rebound, so selection events fired by rebinding
         ' are ignored. Fields are filled only when the user name is still empty.
@@ -548,7 +548,7 @@ Partial Public Class FrmMain
                 If bolAddNewUser = True Then
                     If Not IsDBNull(CboUserClients.SelectedValue) Then
                         TxbUserName.Text = CboUserClients.Text.Split("-")(0).Trim & "@empresa.example"
-                        TxbUserName_2.Text = CboUserClients.SelectedValue
+                        TxbUserFullName.Text = CboUserClients.SelectedValue
                     End If
                 End If
             End If
@@ -639,7 +639,7 @@ Partial Public Class FrmMain
         bolCbo = True
     End Sub
 
-    Private Sub CboClients_Click(sender As Object, e As EventArgs) Handles CboUserClients.Click
+    Private Sub CboUserClients_Click(sender As Object, e As EventArgs) Handles CboUserClients.Click
 
         ' The first click on an empty combo only loads it; the selection is not read until a later
         ' click.

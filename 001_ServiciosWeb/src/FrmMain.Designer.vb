@@ -15,13 +15,13 @@ Partial Class FrmMain
         Me.Label7 = New System.Windows.Forms.Label()
         Me.TxbUserEmail = New System.Windows.Forms.TextBox()
         Me.Label6 = New System.Windows.Forms.Label()
-        Me.TxbUserName_2 = New System.Windows.Forms.TextBox()
+        Me.TxbUserFullName = New System.Windows.Forms.TextBox()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.TxbUserName = New System.Windows.Forms.TextBox()
         Me.BtnDelUser = New System.Windows.Forms.Button()
         Me.BtnSaveUsr = New System.Windows.Forms.Button()
         Me.BtnUsersClear = New System.Windows.Forms.Button()
-        Me.BtnUpdateUser = New System.Windows.Forms.Button()
+        Me.BtnUserCardex = New System.Windows.Forms.Button()
         Me.BtnUsersAddNew = New System.Windows.Forms.Button()
         Me.DgvUsers = New System.Windows.Forms.DataGridView()
         Me.TxbPath = New System.Windows.Forms.TextBox()
@@ -118,8 +118,8 @@ Partial Class FrmMain
         Me.Label14 = New System.Windows.Forms.Label()
         Me.LblStatusSwagger = New System.Windows.Forms.Label()
         Me.LblIpAddrSwagger = New System.Windows.Forms.Label()
-        Me.Label12 = New System.Windows.Forms.Label()
-        Me.TxbRead = New System.Windows.Forms.Button()
+        Me.LblPath = New System.Windows.Forms.Label()
+        Me.BtnRead = New System.Windows.Forms.Button()
         Me.BtnSaveCfg = New System.Windows.Forms.Button()
         Me.Swagger_Tabs = New System.Windows.Forms.TabControl()
         Me.TbUsers = New System.Windows.Forms.TabPage()
@@ -185,7 +185,7 @@ Partial Class FrmMain
         Me.Label38 = New System.Windows.Forms.Label()
         Me.DGVSuc = New System.Windows.Forms.DataGridView()
         Me.TbSwagger = New System.Windows.Forms.TabPage()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.BtnSaveCfgSwagger = New System.Windows.Forms.Button()
         Me.TbJWT = New System.Windows.Forms.TabPage()
         Me.BtnHideTabs = New System.Windows.Forms.Button()
         Me.TbGrupos = New System.Windows.Forms.TabPage()
@@ -196,9 +196,9 @@ Partial Class FrmMain
         Me.TxbGroupDescripcion = New System.Windows.Forms.TextBox()
         Me.DgvGrupos = New System.Windows.Forms.DataGridView()
         Me.TxbSQLPolServer_ = New System.Windows.Forms.TextBox()
-        Me.Label26 = New System.Windows.Forms.Label()
+        Me.LblSQLPolServer = New System.Windows.Forms.Label()
         Me.TxbSQLLicence_ = New System.Windows.Forms.TextBox()
-        Me.Label32 = New System.Windows.Forms.Label()
+        Me.LblSQLLicense = New System.Windows.Forms.Label()
         Me.LbliSum = New System.Windows.Forms.Label()
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
         Me.TxbSQLSvcServer_ = New System.Windows.Forms.TextBox()
@@ -292,13 +292,13 @@ Partial Class FrmMain
         Me.Label6.TabIndex = 30
         Me.Label6.Text = "Nombre"
         '
-        'TxbUserName_2
+        'TxbUserFullName
         '
-        Me.TxbUserName_2.Location = New System.Drawing.Point(600, 75)
-        Me.TxbUserName_2.MaxLength = 512
-        Me.TxbUserName_2.Name = "TxbUserName_2"
-        Me.TxbUserName_2.Size = New System.Drawing.Size(232, 20)
-        Me.TxbUserName_2.TabIndex = 2
+        Me.TxbUserFullName.Location = New System.Drawing.Point(600, 75)
+        Me.TxbUserFullName.MaxLength = 512
+        Me.TxbUserFullName.Name = "TxbUserFullName"
+        Me.TxbUserFullName.Size = New System.Drawing.Size(232, 20)
+        Me.TxbUserFullName.TabIndex = 2
         '
         'Label1
         '
@@ -344,14 +344,14 @@ Partial Class FrmMain
         Me.BtnUsersClear.Text = "Limpiar"
         Me.BtnUsersClear.UseVisualStyleBackColor = True
         '
-        'BtnUpdateUser
+        'BtnUserCardex
         '
-        Me.BtnUpdateUser.Location = New System.Drawing.Point(551, 347)
-        Me.BtnUpdateUser.Name = "BtnUpdateUser"
-        Me.BtnUpdateUser.Size = New System.Drawing.Size(88, 34)
-        Me.BtnUpdateUser.TabIndex = 7
-        Me.BtnUpdateUser.Text = "Cardex"
-        Me.BtnUpdateUser.UseVisualStyleBackColor = True
+        Me.BtnUserCardex.Location = New System.Drawing.Point(551, 347)
+        Me.BtnUserCardex.Name = "BtnUserCardex"
+        Me.BtnUserCardex.Size = New System.Drawing.Size(88, 34)
+        Me.BtnUserCardex.TabIndex = 7
+        Me.BtnUserCardex.Text = "Cardex"
+        Me.BtnUserCardex.UseVisualStyleBackColor = True
         '
         'BtnUsersAddNew
         '
@@ -412,7 +412,7 @@ Partial Class FrmMain
         Me.GrpBoxUsers.Controls.Add(Me.CboUserRoles)
         Me.GrpBoxUsers.Controls.Add(Me.DgvUsers)
         Me.GrpBoxUsers.Controls.Add(Me.BtnUsersAddNew)
-        Me.GrpBoxUsers.Controls.Add(Me.BtnUpdateUser)
+        Me.GrpBoxUsers.Controls.Add(Me.BtnUserCardex)
         Me.GrpBoxUsers.Controls.Add(Me.BtnChangeUserPass)
         Me.GrpBoxUsers.Controls.Add(Me.BtnUsersClear)
         Me.GrpBoxUsers.Controls.Add(Me.LblLast)
@@ -424,7 +424,7 @@ Partial Class FrmMain
         Me.GrpBoxUsers.Controls.Add(Me.Label7)
         Me.GrpBoxUsers.Controls.Add(Me.Label1)
         Me.GrpBoxUsers.Controls.Add(Me.TxbUserEmail)
-        Me.GrpBoxUsers.Controls.Add(Me.TxbUserName_2)
+        Me.GrpBoxUsers.Controls.Add(Me.TxbUserFullName)
         Me.GrpBoxUsers.Controls.Add(Me.Label6)
         Me.GrpBoxUsers.Location = New System.Drawing.Point(29, 6)
         Me.GrpBoxUsers.Name = "GrpBoxUsers"
@@ -1314,23 +1314,23 @@ Partial Class FrmMain
         Me.LblIpAddrSwagger.TabIndex = 41
         Me.LblIpAddrSwagger.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
-        'Label12
+        'LblPath
         '
-        Me.Label12.AutoSize = True
-        Me.Label12.Location = New System.Drawing.Point(16, 15)
-        Me.Label12.Name = "Label12"
-        Me.Label12.Size = New System.Drawing.Size(31, 13)
-        Me.Label12.TabIndex = 44
-        Me.Label12.Text = "Ruta"
+        Me.LblPath.AutoSize = True
+        Me.LblPath.Location = New System.Drawing.Point(16, 15)
+        Me.LblPath.Name = "LblPath"
+        Me.LblPath.Size = New System.Drawing.Size(31, 13)
+        Me.LblPath.TabIndex = 44
+        Me.LblPath.Text = "Ruta"
         '
-        'TxbRead
+        'BtnRead
         '
-        Me.TxbRead.Location = New System.Drawing.Point(412, 11)
-        Me.TxbRead.Name = "TxbRead"
-        Me.TxbRead.Size = New System.Drawing.Size(75, 22)
-        Me.TxbRead.TabIndex = 0
-        Me.TxbRead.Text = "Abrir"
-        Me.TxbRead.UseVisualStyleBackColor = True
+        Me.BtnRead.Location = New System.Drawing.Point(412, 11)
+        Me.BtnRead.Name = "BtnRead"
+        Me.BtnRead.Size = New System.Drawing.Size(75, 22)
+        Me.BtnRead.TabIndex = 0
+        Me.BtnRead.Text = "Abrir"
+        Me.BtnRead.UseVisualStyleBackColor = True
         '
         'BtnSaveCfg
         '
@@ -1975,7 +1975,7 @@ Partial Class FrmMain
         '
         'TbSwagger
         '
-        Me.TbSwagger.Controls.Add(Me.Button1)
+        Me.TbSwagger.Controls.Add(Me.BtnSaveCfgSwagger)
         Me.TbSwagger.Controls.Add(Me.GrpSwaggerUsers)
         Me.TbSwagger.Controls.Add(Me.GrpBoxSwagger)
         Me.TbSwagger.Location = New System.Drawing.Point(4, 22)
@@ -1986,14 +1986,14 @@ Partial Class FrmMain
         Me.TbSwagger.Text = "Swagger"
         Me.TbSwagger.UseVisualStyleBackColor = True
         '
-        'Button1
+        'BtnSaveCfgSwagger
         '
-        Me.Button1.Location = New System.Drawing.Point(756, 366)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(88, 34)
-        Me.Button1.TabIndex = 47
-        Me.Button1.Text = "Grabar Cfg"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.BtnSaveCfgSwagger.Location = New System.Drawing.Point(756, 366)
+        Me.BtnSaveCfgSwagger.Name = "BtnSaveCfgSwagger"
+        Me.BtnSaveCfgSwagger.Size = New System.Drawing.Size(88, 34)
+        Me.BtnSaveCfgSwagger.TabIndex = 47
+        Me.BtnSaveCfgSwagger.Text = "Grabar Cfg"
+        Me.BtnSaveCfgSwagger.UseVisualStyleBackColor = True
         '
         'TbJWT
         '
@@ -2094,14 +2094,14 @@ Partial Class FrmMain
         Me.TxbSQLPolServer_.Size = New System.Drawing.Size(200, 20)
         Me.TxbSQLPolServer_.TabIndex = 67
         '
-        'Label26
+        'LblSQLPolServer
         '
-        Me.Label26.AutoSize = True
-        Me.Label26.Location = New System.Drawing.Point(492, 16)
-        Me.Label26.Name = "Label26"
-        Me.Label26.Size = New System.Drawing.Size(103, 13)
-        Me.Label26.TabIndex = 68
-        Me.Label26.Text = "BDPol SQL Server"
+        Me.LblSQLPolServer.AutoSize = True
+        Me.LblSQLPolServer.Location = New System.Drawing.Point(492, 16)
+        Me.LblSQLPolServer.Name = "LblSQLPolServer"
+        Me.LblSQLPolServer.Size = New System.Drawing.Size(103, 13)
+        Me.LblSQLPolServer.TabIndex = 68
+        Me.LblSQLPolServer.Text = "BDPol SQL Server"
         '
         'TxbSQLLicence_
         '
@@ -2112,14 +2112,14 @@ Partial Class FrmMain
         Me.TxbSQLLicence_.Size = New System.Drawing.Size(44, 20)
         Me.TxbSQLLicence_.TabIndex = 69
         '
-        'Label32
+        'LblSQLLicense
         '
-        Me.Label32.AutoSize = True
-        Me.Label32.Location = New System.Drawing.Point(800, 20)
-        Me.Label32.Name = "Label32"
-        Me.Label32.Size = New System.Drawing.Size(55, 13)
-        Me.Label32.TabIndex = 70
-        Me.Label32.Text = "Licencia"
+        Me.LblSQLLicense.AutoSize = True
+        Me.LblSQLLicense.Location = New System.Drawing.Point(800, 20)
+        Me.LblSQLLicense.Name = "LblSQLLicense"
+        Me.LblSQLLicense.Size = New System.Drawing.Size(55, 13)
+        Me.LblSQLLicense.TabIndex = 70
+        Me.LblSQLLicense.Text = "Licencia"
         '
         'LbliSum
         '
@@ -2168,13 +2168,13 @@ Partial Class FrmMain
         Me.Controls.Add(Me.TxbSQLSvcServer_)
         Me.Controls.Add(Me.Label33)
         Me.Controls.Add(Me.LbliSum)
-        Me.Controls.Add(Me.Label32)
+        Me.Controls.Add(Me.LblSQLLicense)
         Me.Controls.Add(Me.TxbSQLLicence_)
         Me.Controls.Add(Me.TxbSQLPolServer_)
-        Me.Controls.Add(Me.Label26)
+        Me.Controls.Add(Me.LblSQLPolServer)
         Me.Controls.Add(Me.Swagger_Tabs)
-        Me.Controls.Add(Me.TxbRead)
-        Me.Controls.Add(Me.Label12)
+        Me.Controls.Add(Me.BtnRead)
+        Me.Controls.Add(Me.LblPath)
         Me.Controls.Add(Me.BtnGetPath)
         Me.Controls.Add(Me.TxbPath)
         Me.Font = New System.Drawing.Font("Consolas", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2228,13 +2228,13 @@ Partial Class FrmMain
     Friend WithEvents Label7 As Label
     Friend WithEvents TxbUserEmail As TextBox
     Friend WithEvents Label6 As Label
-    Friend WithEvents TxbUserName_2 As TextBox
+    Friend WithEvents TxbUserFullName As TextBox
     Friend WithEvents Label1 As Label
     Friend WithEvents TxbUserName As TextBox
     Friend WithEvents BtnDelUser As Button
     Friend WithEvents BtnSaveUsr As Button
     Friend WithEvents BtnUsersClear As Button
-    Friend WithEvents BtnUpdateUser As Button
+    Friend WithEvents BtnUserCardex As Button
     Friend WithEvents BtnUsersAddNew As Button
     Friend WithEvents DgvUsers As DataGridView
     Friend WithEvents TxbPath As TextBox
@@ -2286,8 +2286,8 @@ Partial Class FrmMain
     Friend WithEvents TxbUserNameSwagger As System.Windows.Forms.TextBox
     Friend WithEvents Label19 As System.Windows.Forms.Label
     Friend WithEvents ChkAccessControl As System.Windows.Forms.CheckBox
-    Friend WithEvents Label12 As System.Windows.Forms.Label
-    Friend WithEvents TxbRead As Button
+    Friend WithEvents LblPath As System.Windows.Forms.Label
+    Friend WithEvents BtnRead As Button
     Friend WithEvents TxbUserRolId As TextBox
     Friend WithEvents ChkSwagModels As CheckBox
     Friend WithEvents BtnGenRandomBytes As Button
@@ -2322,7 +2322,7 @@ Partial Class FrmMain
     Friend WithEvents Label25 As Label
     Friend WithEvents CboUserClients As ComboBox
     Friend WithEvents TxbSQLPolServer_ As TextBox
-    Friend WithEvents Label26 As Label
+    Friend WithEvents LblSQLPolServer As Label
     Friend WithEvents TbClients As TabPage
     Friend WithEvents GrpBoxClients As GroupBox
     Friend WithEvents TxbClientsNomCom As TextBox
@@ -2357,7 +2357,7 @@ Partial Class FrmMain
     Friend WithEvents Label29 As Label
     Friend WithEvents Label30 As Label
     Friend WithEvents TxbClientsId As TextBox
-    Friend WithEvents Label32 As Label
+    Friend WithEvents LblSQLLicense As Label
     Friend WithEvents TxbSQLLicence_ As TextBox
     Friend WithEvents BtnHideTabs As Button
     Friend WithEvents LbliSum As Label
@@ -2415,7 +2415,7 @@ Partial Class FrmMain
     Friend WithEvents TxbGroupDescripcion As TextBox
     Friend WithEvents DgvGrupos As DataGridView
     Friend WithEvents BtnGroupDel As Button
-    Friend WithEvents Button1 As Button
+    Friend WithEvents BtnSaveCfgSwagger As Button
     Friend WithEvents CboSystem As ComboBox
 
 End Class

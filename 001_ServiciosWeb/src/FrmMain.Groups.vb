@@ -108,7 +108,7 @@ Partial Public Class FrmMain
         End If
 
     End Sub
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles BtnApiUsers.Click
+    Private Sub BtnApiUsers_Click(sender As Object, e As EventArgs) Handles BtnApiUsers.Click
 
         If Not IsNumeric(TxbUserID.Text) Then Exit Sub
         Vars.mUsername = TxbUserName.Text
@@ -133,7 +133,7 @@ Partial Public Class FrmMain
         Getusers()
 
     End Sub
-    Private Sub BtnAddDel_Click(sender As Object, e As EventArgs) Handles BtnGroupAdd.Click
+    Private Sub BtnGroupAdd_Click(sender As Object, e As EventArgs) Handles BtnGroupAdd.Click
 
         If AddGroup() Then
             GetGrupos()
@@ -248,7 +248,7 @@ Partial Public Class FrmMain
         bolCboGroup = True
 
     End Sub
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub BtnSaveCfgSwagger_Click(sender As Object, e As EventArgs) Handles BtnSaveCfgSwagger.Click
         SaveData()
     End Sub
     Private Sub CboSystem_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboSystem.SelectedIndexChanged

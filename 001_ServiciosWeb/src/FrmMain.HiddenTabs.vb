@@ -7,7 +7,7 @@ Partial Public Class FrmMain
     ''' The JWT, Swagger and Groups tabs come back after three clicks on these labels; iSum counts
     ''' them in LbliSum and bolSum tells that the tabs are shown.
     ''' </summary>
-    Private Sub LabelsSum_Click(sender As Object, e As EventArgs) Handles Label12.Click, Label26.Click, Label32.Click
+    Private Sub LabelsSum_Click(sender As Object, e As EventArgs) Handles LblPath.Click, LblSQLPolServer.Click, LblSQLLicense.Click
         If bolSum Then Exit Sub
         iSum += 1
         LbliSum.Text = CStr(iSum)

@@ -44,7 +44,7 @@ Partial Public Class FrmMain
 
         BtnUsersAddNew.Enabled = False
         BtnUsersClear.Enabled = False
-        BtnUpdateUser.Enabled = False
+        BtnUserCardex.Enabled = False
         BtnSaveUsr.Enabled = False
         BtnDelUser.Enabled = False
         BtnResetUserPass.Enabled = False

@@ -149,7 +149,7 @@ Partial Public Class FrmMain
         GrpWebCfgEnabled(ChkWebCfg.Checked)
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles BtnSaveJwt.Click
+    Private Sub BtnSaveJwt_Click(sender As Object, e As EventArgs) Handles BtnSaveJwt.Click
         SaveJWTJsonCFG()
     End Sub
 
@@ -318,7 +318,7 @@ Partial Public Class FrmMain
         End Try
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles BtnDefaultJWT.Click
+    Private Sub BtnDefaultJWT_Click(sender As Object, e As EventArgs) Handles BtnDefaultJWT.Click
         CreateDefaultJWTParameters()
     End Sub
 

@@ -34,7 +34,7 @@ Partial Public Class FrmMain
 
         Dim dgvR As DataGridViewRow = DgvUsers.Rows(intRow)
 
-        ' Off before the combos change, so CboClients_SelectedIndexChanged does not write a new
+        ' Off before the combos change, so CboUserClients_SelectedIndexChanged does not write a new
         ' user's name over the picked one.
         bolAddNewUser = False
         intDGVUsersSelectedIndex = intRow
@@ -42,11 +42,11 @@ Partial Public Class FrmMain
         ClearUsersGroupData()
         TxbSta(GrpBoxUsers.Controls, True)
 
-        ' The user name is set first: CboClients_SelectedIndexChanged only fills an empty one.
+        ' The user name is set first: CboUserClients_SelectedIndexChanged only fills an empty one.
         TxbUserID.Text = UserCell(dgvR, "id")
         If mMSSQL Then
             TxbUserName.Text = UserCell(dgvR, "usuario")
-            TxbUserName_2.Text = UserCell(dgvR, "nombre")
+            TxbUserFullName.Text = UserCell(dgvR, "nombre")
             TxbUserEmail.Text = UserCell(dgvR, "email")
             SelectRole(UserCell(dgvR, "rol"), UserCell(dgvR, "rol_id"))
 
@@ -228,7 +228,7 @@ Partial Public Class FrmMain
         ChkMinutes.Enabled = ChkOnlyToday.Checked
         TxbMinutes.Enabled = ChkMinutes.Checked
         If Not mMSSQL Then
-            TxbUserName_2.Enabled = False
+            TxbUserFullName.Enabled = False
             CboUserClients.Enabled = False
             ChkOnlyToday.Enabled = False
             ChkMinutes.Enabled = False
@@ -249,7 +249,7 @@ Partial Public Class FrmMain
         BtnDelUser.Enabled = bolPicked
         BtnResetUserPass.Enabled = bolPicked
         BtnTokensUser.Enabled = bolPicked
-        BtnUpdateUser.Enabled = bolPicked
+        BtnUserCardex.Enabled = bolPicked
         BtnChangeUserPass.Enabled = bolPicked AndAlso mMSSQL
         BtnApiUsers.Enabled = bolPicked AndAlso mMSSQL
         BtnSucAdicionales.Enabled = bolPicked AndAlso mMSSQL
@@ -269,7 +269,7 @@ Partial Public Class FrmMain
         ' enables New and Clear.
         BtnUsersAddNew.Enabled = bolReadData
         BtnUsersClear.Enabled = bolReadData
-        BtnUpdateUser.Enabled = False
+        BtnUserCardex.Enabled = False
         BtnSaveUsr.Enabled = False
         BtnDelUser.Enabled = False
         BtnResetUserPass.Enabled = False
@@ -445,7 +445,7 @@ SELECT 0"
     ''' </summary>
     Sub AddUserParameters(cmd As SqlCommand)
         With cmd.Parameters
-            .Add("@nombre", SqlDbType.NVarChar).Value = TxbUserName_2.Text.Trim
+            .Add("@nombre", SqlDbType.NVarChar).Value = TxbUserFullName.Text.Trim
             .Add("@email", SqlDbType.NVarChar).Value = TxbUserEmail.Text.Trim
             .Add("@rol", SqlDbType.NVarChar).Value = CboUserRoles.Text
             .Add("@rol_id", SqlDbType.Int).Value = GroupRoleId()
@@ -603,7 +603,7 @@ SELECT 0"
     ''' <summary>
     ''' "Cardex": the Kardex entries of the picked user (FrmValidaciones type 2 reads Vars.mUsername).
     ''' </summary>
-    Private Sub BtnUpdateUser_Click(sender As Object, e As EventArgs) Handles BtnUpdateUser.Click
+    Private Sub BtnUserCardex_Click(sender As Object, e As EventArgs) Handles BtnUserCardex.Click
 
         If String.IsNullOrWhiteSpace(TxbUserName.Text) Then
             Exit Sub
