@@ -6,7 +6,6 @@ Public Class Manager
 #Region "Servicios"
 
     Function GetServices(ByVal cliente As String, ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String) As Object
-        Dim obj As Object
         Dim response As ServicesResponse
 
         'Inicializa Variables de reporte de errores
@@ -23,13 +22,11 @@ Public Class Manager
         'Escribe en Kardex
         AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Cliente: " & cliente)
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
 
     End Function
 
     Function GETClientsList(ByVal logo As String, ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String) As Object
-        Dim obj As Object
         Dim response As ClientsResponse
 
         'Inicializa Variables de reporte de errores
@@ -46,12 +43,10 @@ Public Class Manager
         'Escribe en Kardex
         AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Cliente: % ")
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
     End Function
 
     Function GetClient(ByVal client As String, ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String) As Object
-        Dim obj As Object
         Dim response As ClientsResponse
 
         'Inicializa Variables de reporte de errores
@@ -65,12 +60,10 @@ Public Class Manager
 
         response = GetClient(client)
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
     End Function
 
     Function POSTClient(ByVal body As String, ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String) As Object
-        Dim obj As Object
         Dim response As ClientsResponse
 
         'Inicializa Variables de reporte de errores
@@ -89,12 +82,10 @@ Public Class Manager
         'Escribe en Kardex
         AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Cliente: " & mGC)
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
     End Function
 
     Function PATCHClient(ByVal body As String, ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String) As Object
-        Dim obj As Object
         Dim response As ClientsResponse
 
         'Inicializa Variables de reporte de errores
@@ -108,8 +99,7 @@ Public Class Manager
 
         response = UpdateClient(body)
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
 
     End Function
 
@@ -118,7 +108,6 @@ Public Class Manager
 #Region "Usuarios"
 
     Function PatchUserIos(ByVal user As String, ByVal body As String, ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String) As Object
-        Dim obj As Object
         Dim response As UsersResponseIos
 
         'Inicializa Variables de reporte de errores
@@ -137,12 +126,10 @@ Public Class Manager
         'Escribe en Kardex
         AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Usuario: " & user & " - Body: " & HidePassword(body))
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
     End Function
 
     Function GetUsers(ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String, Optional ByVal group As String = "") As Object
-        Dim obj As Object
         Dim response As UsersResponse
 
         'Inicializa Variables de reporte de errores
@@ -159,12 +146,10 @@ Public Class Manager
         'Escribe en Kardex
         AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Usuario: %")
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
     End Function
 
     Function GetUser(ByVal usuario As String, ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String) As Object
-        Dim obj As Object
         Dim response As UsersResponse
 
         'Inicializa Variables de reporte de errores
@@ -181,12 +166,10 @@ Public Class Manager
         'Escribe en Kardex
         AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Usuario: " & usuario)
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
     End Function
 
     Function PostUserApi(ByVal body As String, ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String) As Object
-        Dim obj As Object
         Dim response As UsersResponse
 
         'Inicializa Variables de reporte de errores
@@ -205,12 +188,10 @@ Public Class Manager
         'Escribe en Kardex
         AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Cliente: " & mGC & " - Body: " & HidePassword(body))
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
     End Function
 
     Function PatchUserApi(ByVal user As String, ByVal body As String, ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String) As Object
-        Dim obj As Object
         Dim response As UsersResponse
 
         'Inicializa Variables de reporte de errores
@@ -227,12 +208,10 @@ Public Class Manager
         'Escribe en Kardex
         AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Usuario: " & user & " - Body: " & HidePassword(body))
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
     End Function
 
     Function DeleteUserApi(ByVal user As String, ByVal ip As String, ByVal stGUID As String, ByVal uri As String, ByVal userid As String, ByVal username As String, ByVal method As String) As Object
-        Dim obj As Object
         Dim response As UsersResponse
 
         'Inicializa Variables de reporte de errores
@@ -249,8 +228,7 @@ Public Class Manager
         'Escribe en Kardex
         AddToCardex(uri, method, mDllStatus, mDllMsg, userid, username, "Usuario: " & user)
 
-        obj = JsonConvert.SerializeObject(response, Formatting.Indented).ToString
-        Return obj
+        Return JsonConvert.SerializeObject(response, Formatting.Indented)
     End Function
 
 #End Region
@@ -272,8 +250,6 @@ Public Class Manager
             objData.msg = mDllMsg
             mDllStatus = "500"
             objData.status = mDllStatus
-            JsonConvert.SerializeObject(objData, Formatting.Indented).ToString
-
             Return objData
         End If
 
@@ -417,8 +393,6 @@ Public Class Manager
             objData.msg = mDllMsg
             mDllStatus = "500"
             objData.status = mDllStatus
-            JsonConvert.SerializeObject(objData, Formatting.Indented).ToString
-
             Return objData
         End If
 
@@ -463,25 +437,22 @@ SELECT 0"
                         .Connection = cnt
                         .CommandType = CommandType.Text
                         .CommandText = sAction
-                        Dim NewCmd As SqlClient.SqlCommand = cmd
-                        With NewCmd
-                            .Parameters.Add("@cliente_cve", SqlDbType.Char).Value = strClientName
-                            .Parameters.Add("@nombre", SqlDbType.Char).Value = nombre
-                            .Parameters.Add("@nombreComercial", SqlDbType.Char).Value = nombreComercial
-                            .Parameters.Add("@rfc", SqlDbType.Char).Value = rfc
-                            .Parameters.Add("@zona", SqlDbType.Char).Value = zona
-                            .Parameters.Add("@oficina", SqlDbType.Char).Value = Oficina
-                            .Parameters.Add("@certificados", SqlDbType.Int).Value = certificados
-                            .Parameters.Add("@certificadosURL", SqlDbType.Char).Value = certificadosURL
-                            .Parameters.Add("@recompensas", SqlDbType.Int).Value = recompensas
-                            .Parameters.Add("@recompensasURL", SqlDbType.Char).Value = recompensasURL
-                            .Parameters.Add("@facturacion", SqlDbType.Int).Value = facturacion
-                            .Parameters.Add("@facturacionURL", SqlDbType.Char).Value = facturacionURL
-                            .Parameters.Add("@ordenesWeb", SqlDbType.Int).Value = ordenesweb
-                            .Parameters.Add("@ordenesWebURL", SqlDbType.Char).Value = ordenesWebURL
-                            .Parameters.Add("@reportes", SqlDbType.Int).Value = reportes
-                            .Parameters.Add("@reportesURL", SqlDbType.Char).Value = reportesURL
-                        End With
+                        .Parameters.Add("@cliente_cve", SqlDbType.Char).Value = strClientName
+                        .Parameters.Add("@nombre", SqlDbType.Char).Value = nombre
+                        .Parameters.Add("@nombreComercial", SqlDbType.Char).Value = nombreComercial
+                        .Parameters.Add("@rfc", SqlDbType.Char).Value = rfc
+                        .Parameters.Add("@zona", SqlDbType.Char).Value = zona
+                        .Parameters.Add("@oficina", SqlDbType.Char).Value = Oficina
+                        .Parameters.Add("@certificados", SqlDbType.Int).Value = certificados
+                        .Parameters.Add("@certificadosURL", SqlDbType.Char).Value = certificadosURL
+                        .Parameters.Add("@recompensas", SqlDbType.Int).Value = recompensas
+                        .Parameters.Add("@recompensasURL", SqlDbType.Char).Value = recompensasURL
+                        .Parameters.Add("@facturacion", SqlDbType.Int).Value = facturacion
+                        .Parameters.Add("@facturacionURL", SqlDbType.Char).Value = facturacionURL
+                        .Parameters.Add("@ordenesWeb", SqlDbType.Int).Value = ordenesweb
+                        .Parameters.Add("@ordenesWebURL", SqlDbType.Char).Value = ordenesWebURL
+                        .Parameters.Add("@reportes", SqlDbType.Int).Value = reportes
+                        .Parameters.Add("@reportesURL", SqlDbType.Char).Value = reportesURL
                         cnt.Open()
                         nAccion = CInt(cmd.ExecuteScalar())
                         cmd.Parameters.Clear()
@@ -490,7 +461,6 @@ SELECT 0"
             End Using
 
             'leer el registro agregado para generar el Response
-            Dim clientdata As New ClientData
             Dim clients As New List(Of ClientData)
             Dim dtCltesServicios As New DataTable
             Using cnt As New SqlConnection(mStrBDSvcConn)
@@ -518,7 +488,7 @@ SELECT 0"
                     cliente.certificados = dt("certificados")
                     cliente.certificadosURL = dt("certificadosURL").ToString()
                     cliente.ordenesWeb = CInt(dt("ordenesWeb"))
-                    cliente.ordenesWebURL = (dt("ordenesWebURL"))
+                    cliente.ordenesWebURL = dt("ordenesWebURL")
                     cliente.facturacion = CInt(dt("facturacion"))
                     cliente.facturacionURL = dt("facturacionURL").ToString()
                     cliente.recompensas = dt("recompensas")
@@ -527,8 +497,7 @@ SELECT 0"
                     cliente.reportesURL = dt("reportesURL").ToString()
                     cliente.rfc = dt("rfc")
                     cliente.id = CInt(dt("id"))
-                    clientdata = cliente
-                    clients.Add(clientdata)
+                    clients.Add(cliente)
                 Next
             End If
 
@@ -593,14 +562,11 @@ SELECT 0"
             objData.msg = mDllMsg
             mDllStatus = "500"
             objData.status = mDllStatus
-            JsonConvert.SerializeObject(objData, Formatting.Indented).ToString
-
             Return objData
         End If
 
         Try
 
-            Dim clientdata As New ClientData
             Dim clients As New List(Of ClientData)
 
             Dim dtCltesServicios As New DataTable
@@ -628,7 +594,7 @@ SELECT 0"
                     cliente.certificados = dt("certificados")
                     cliente.certificadosURL = dt("certificadosURL").ToString()
                     cliente.ordenesWeb = CInt(dt("ordenesWeb"))
-                    cliente.ordenesWebURL = (dt("ordenesWebURL"))
+                    cliente.ordenesWebURL = dt("ordenesWebURL")
                     cliente.facturacion = CInt(dt("facturacion"))
                     cliente.facturacionURL = dt("facturacionURL").ToString()
                     cliente.recompensas = dt("recompensas")
@@ -637,15 +603,13 @@ SELECT 0"
                     cliente.reportesURL = dt("reportesURL").ToString()
                     cliente.rfc = dt("rfc")
                     cliente.id = CInt(dt("id"))
-                    clientdata = cliente
-
                     If logo = "1" Then
                         'logo
                         If (Not IsDBNull(dt("logo"))) Then
-                            clientdata.logo64 = Convert.ToBase64String(dt("logo"))
+                            cliente.logo64 = Convert.ToBase64String(dt("logo"))
                         End If
                     End If
-                    clients.Add(clientdata)
+                    clients.Add(cliente)
                 Next
             End If
 
@@ -800,7 +764,7 @@ facturacionURL = @facturacionURL, ordenesWeb = @ordenesWeb, ordenesWebURL = @ord
                 If (sPassword = Nothing) Then
                     sNewPass = dtUsuarios.Rows(0)("password").ToString()
                 Else
-                    sNewPass = (SimpleHash.ComputeHash(sPassword, "SHA256", Nothing))
+                    sNewPass = SimpleHash.ComputeHash(sPassword, "SHA256", Nothing)
                 End If
 
                 If (sName = Nothing) Then
@@ -919,7 +883,7 @@ facturacionURL = @facturacionURL, ordenesWeb = @ordenesWeb, ordenesWebURL = @ord
                     Dim users As New Userdata
                     users.cliente_cve = dt("cliente_cve").ToString()
                     users.email = dt("email").ToString()
-                    users.lastAccess = CDate(CDate(dt("ultimoAcceso")))
+                    users.lastAccess = CDate(dt("ultimoAcceso"))
                     users.lastIpaddr = dt("ultimoIpaddr").ToString()
                     users.userId = dt("id")
                     users.role = dt("rol").ToString()
@@ -961,13 +925,12 @@ facturacionURL = @facturacionURL, ordenesWeb = @ordenesWeb, ordenesWebURL = @ord
 
     Private Function InsertNewUserApi(ByVal body As String) As UsersResponse
         Dim objData As New UsersResponse
-        Dim NewUser As String = New String("")
-        Dim NewPass As String = New String("")
-        Dim NewName As String = New String("")
-        Dim NewRole As String = New String("")
-        Dim NewClient As String = New String("")
-        Dim mIp_Address As String = New String("")
-        Dim sClienteK As String = New String("")
+        Dim NewUser As String = String.Empty
+        Dim NewPass As String = String.Empty
+        Dim NewName As String = String.Empty
+        Dim NewRole As String = String.Empty
+        Dim NewEmail As String = String.Empty
+        Dim NewClientCve As String = String.Empty
 
         'Valida mAuthorityId Correcto
         'Si NO es correcto --> Sale con error
@@ -985,8 +948,8 @@ facturacionURL = @facturacionURL, ordenesWeb = @ordenesWeb, ordenesWebURL = @ord
 
             Dim postdata As Userdata = JsonConvert.DeserializeObject(Of Userdata)(body)
             NewUser = postdata.username
-            sClienteK = postdata.cliente_cve
-            NewClient = postdata.email
+            NewClientCve = postdata.cliente_cve
+            NewEmail = postdata.email
             NewName = postdata.name
             Dim NewGroupId As Object
             If (String.IsNullOrEmpty(postdata.apiGroupId)) Then
@@ -996,14 +959,13 @@ facturacionURL = @facturacionURL, ordenesWeb = @ordenesWeb, ordenesWebURL = @ord
             End If
             NewRole = postdata.role
             Dim NewRoleId As Integer = postdata.roleId
-            Dim NewStatus As Boolean = If(postdata.status <> 0, True, False)
+            Dim NewStatus As Boolean = postdata.status <> 0
             If (postdata.password = Nothing) Then
                 NewPass = postdata.cliente_cve
             Else
                 NewPass = Decompress(postdata.password)
             End If
-            mIp_Address = mIp
-            Dim flApiUsers As Boolean = If(postdata.apiUsers <> 0, True, False)
+            Dim flApiUsers As Boolean = postdata.apiUsers <> 0
 
             'Definir Action Query
             Dim sAction As String = "
@@ -1022,21 +984,18 @@ SELECT 0"
                         .Connection = cnt
                         .CommandType = CommandType.Text
                         .CommandText = sAction
-                        Dim NewCmd As SqlClient.SqlCommand = cmd
-                        With NewCmd
-                            .Parameters.Add("@usuario", SqlDbType.Char).Value = NewUser
-                            .Parameters.Add("@password", SqlDbType.Char).Value = (SimpleHash.ComputeHash(NewPass, "SHA256", Nothing))
-                            .Parameters.Add("@nombre", SqlDbType.Char).Value = NewName
-                            .Parameters.Add("@email", SqlDbType.Char).Value = NewClient
-                            .Parameters.Add("@rol", SqlDbType.Char).Value = NewRole
-                            .Parameters.Add("@rol_id", SqlDbType.Int).Value = NewRoleId
-                            .Parameters.Add("@cliente_cve", SqlDbType.Char).Value = sClienteK
-                            .Parameters.Add("@estado", SqlDbType.Int).Value = NewStatus
-                            .Parameters.Add("@ultimoIpaddr", SqlDbType.Char).Value = mIp_Address
-                            .Parameters.Add("@soloDatosHoy", SqlDbType.Int).Value = 1
-                            .Parameters.Add("@apiGrupoId", SqlDbType.Int).Value = NewGroupId
-                            .Parameters.Add("@apiUsuariosMod", SqlDbType.Int).Value = flApiUsers
-                        End With
+                        .Parameters.Add("@usuario", SqlDbType.Char).Value = NewUser
+                        .Parameters.Add("@password", SqlDbType.Char).Value = SimpleHash.ComputeHash(NewPass, "SHA256", Nothing)
+                        .Parameters.Add("@nombre", SqlDbType.Char).Value = NewName
+                        .Parameters.Add("@email", SqlDbType.Char).Value = NewEmail
+                        .Parameters.Add("@rol", SqlDbType.Char).Value = NewRole
+                        .Parameters.Add("@rol_id", SqlDbType.Int).Value = NewRoleId
+                        .Parameters.Add("@cliente_cve", SqlDbType.Char).Value = NewClientCve
+                        .Parameters.Add("@estado", SqlDbType.Int).Value = NewStatus
+                        .Parameters.Add("@ultimoIpaddr", SqlDbType.Char).Value = mIp
+                        .Parameters.Add("@soloDatosHoy", SqlDbType.Int).Value = 1
+                        .Parameters.Add("@apiGrupoId", SqlDbType.Int).Value = NewGroupId
+                        .Parameters.Add("@apiUsuariosMod", SqlDbType.Int).Value = flApiUsers
                         cnt.Open()
                         nAccion = CInt(cmd.ExecuteScalar())
                         cmd.Parameters.Clear()
@@ -1220,7 +1179,6 @@ SELECT 0"
                 dtUsuarios = Trim_Datatable(dtUsuarios)
                 Dim postdata As Userdata = JsonConvert.DeserializeObject(Of Userdata)(body)
 
-                Dim NewUserId As Integer = postdata.userId
                 Dim NewClieCve As String = postdata.cliente_cve
                 Dim NewEmail As String = postdata.email
                 Dim NewPassword As String = postdata.password
@@ -1229,7 +1187,7 @@ SELECT 0"
                 Dim NewRoleId As Integer = postdata.roleId
                 Dim NewGroups As Integer = postdata.apiGroupId
                 Dim NewMinsRang As Integer = postdata.minutesRange
-                Dim NeWStatus As Integer = postdata.status
+                Dim NewStatus As Integer = postdata.status
                 Dim NewOnlyToday As Integer = postdata.onlyTodayData
                 Dim NewUsMinsRng As Integer = postdata.useMinutesRange
                 Dim NewApiUsers As Integer = postdata.apiUsers
@@ -1249,20 +1207,12 @@ SELECT 0"
                 Dim sNewApiUsers As Integer
 
                 'El UPDATE es siempre el del usuario de la uri, traiga el body el id que traiga
-                If (NewUserId = -5) Then
-                    sNewUserId = dtUsuarios.Rows(0)("id")
-                Else
-                    If (NewUserId = dtUsuarios.Rows(0)("id")) Then
-                        sNewUserId = dtUsuarios.Rows(0)("id")
-                    Else
-                        sNewUserId = dtUsuarios.Rows(0)("id")
-                    End If
-                End If
+                sNewUserId = dtUsuarios.Rows(0)("id")
 
                 If (NewPassword = Nothing) Then
                     sNewPass = dtUsuarios.Rows(0)("password").ToString()
                 Else
-                    sNewPass = (SimpleHash.ComputeHash(Decompress(NewPassword), "SHA256", Nothing))
+                    sNewPass = SimpleHash.ComputeHash(Decompress(NewPassword), "SHA256", Nothing)
                 End If
 
                 If (NewName = Nothing) Then
@@ -1299,13 +1249,13 @@ SELECT 0"
                     sNewClieCve = NewClieCve
                 End If
 
-                If (NeWStatus = -5) Then
+                If (NewStatus = -5) Then
                     sNewStatus = dtUsuarios.Rows(0)("estado")
                 Else
-                    If (NeWStatus = dtUsuarios.Rows(0)("estado")) Then
+                    If (NewStatus = dtUsuarios.Rows(0)("estado")) Then
                         sNewStatus = dtUsuarios.Rows(0)("estado")
                     Else
-                        sNewStatus = NeWStatus
+                        sNewStatus = NewStatus
                     End If
                 End If
 
@@ -1447,7 +1397,6 @@ SELECT 0"
 
     Public Function DeleteUserDataApi(ByVal usuario As String) As UsersResponse
         Dim objData As New UsersResponse
-        Dim users As New Userdata
         Dim arrUsers As New List(Of Userdata)
 
         'Valida mAuthorityId Correcto
