@@ -107,7 +107,7 @@ Public Class FrmApiUsuarios
             dgv.RowHeadersDefaultCellStyle.Font = New Font("Consolas", 8.0, FontStyle.Regular)
             dgv.RowHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             dgv.RowHeadersVisible = False
-            dgv.RowHeadersWidth = "55"
+            dgv.RowHeadersWidth = 55
             dgv.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             dgv.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
             dgv.ColumnHeadersVisible = True
@@ -147,8 +147,8 @@ Public Class FrmApiUsuarios
             If Vars.dtClientsCbo.Rows.Count > 0 Then
                 CboApiClients.DataSource = Nothing
                 CboApiClients.DataSource = Vars.dtClientsCbo
-                CboApiClients.DisplayMember = Vars.dtClientsCbo.Columns.Item("cve_nom").ToString
-                CboApiClients.ValueMember = Vars.dtClientsCbo.Columns.Item("nombreComercial").ToString
+                CboApiClients.DisplayMember = "cve_nom"
+                CboApiClients.ValueMember = "nombreComercial"
             End If
         Catch ex As Exception
         End Try
@@ -175,7 +175,7 @@ Public Class FrmApiUsuarios
     End Sub
 
     Public Sub SaveStatus()
-        Dim strInsert As String = "UPDATE Usuarios SET apiUsuariosMod = @apiUsuariosMod WHERE id = @id;"
+        Dim strUpdate As String = "UPDATE Usuarios SET apiUsuariosMod = @apiUsuariosMod WHERE id = @id;"
         Dim intUserId As Integer
         Try
             ' A non-numeric user id returns without saving, and without any message.
@@ -189,7 +189,7 @@ Public Class FrmApiUsuarios
                 Using cmd As New SqlCommand
                     cmd.Connection = sc
                     cmd.CommandType = CommandType.Text
-                    cmd.CommandText = strInsert
+                    cmd.CommandText = strUpdate
                     With cmd
                         .Parameters.Add("@id", SqlDbType.Int).Value = intUserId
                         ' The CheckState enum is stored as an integer: Unchecked 0, Checked 1,
@@ -210,7 +210,7 @@ Public Class FrmApiUsuarios
     End Sub
 
     Public Sub SaveMSSQLClient()
-        Dim mysqlstatement As String
+        Dim strQuery As String
         Dim strClientId As String
         ' With nothing selected, the typed text is matched as a prefix of a combo entry. If
         ' nothing matches, nothing is saved.
@@ -226,7 +226,7 @@ Public Class FrmApiUsuarios
             ' One row per user, group and client. A new combination is inserted and returns 1. An
             ' existing one has only its description updated and returns 0, because clienteId is
             ' set to the same value it was matched on.
-            mysqlstatement = "
+            strQuery = "
 IF NOT EXISTS (SELECT * FROM GruposClientes WHERE usuarioId = @usuarioId AND grupoId = @grupoId AND clienteId = @clienteId)
 BEGIN
  INSERT INTO GruposClientes (usuarioId, usuario, grupoId, descripcionGrupo, clienteId, descripcionCliente)
@@ -244,7 +244,7 @@ END;"
                     Using cmd As New SqlCommand
                         cmd.Connection = sc
                         cmd.CommandType = CommandType.Text
-                        cmd.CommandText = mysqlstatement
+                        cmd.CommandText = strQuery
                         With cmd
                             .Parameters.Add("@usuarioId", SqlDbType.Int).Value = Vars.mUserId
                             .Parameters.Add("@usuario", SqlDbType.Char).Value = Vars.mUsername
@@ -255,7 +255,7 @@ END;"
                         End With
                         sc.Open()
 
-                        Dim numberChange As Integer = cmd.ExecuteScalar()
+                        cmd.ExecuteScalar()
                         cmd.Parameters.Clear()
                     End Using
                 End Using
@@ -281,13 +281,13 @@ END;"
         ' passes that same field.
         If intId = -1 Then Exit Sub
         Try
-            Dim mysqlstatement As String
-            mysqlstatement = "DELETE from GruposClientes WHERE id = @id"
+            Dim strQuery As String
+            strQuery = "DELETE from GruposClientes WHERE id = @id"
             Using sc As New SqlConnection(VarsSubsFunc.mStrBDSvcConn)
                 Using cmd As New SqlCommand
                     cmd.Connection = sc
                     cmd.CommandType = CommandType.Text
-                    cmd.CommandText = mysqlstatement
+                    cmd.CommandText = strQuery
                     cmd.Parameters.AddWithValue("@id", CStr(id))
 
                     sc.Open()
@@ -323,8 +323,7 @@ END;"
                 TxbClienteDescripcion.Text = Vars.DGVReadNullAsEmptyString(dgvR, "descripcionCliente")
                 ' FindString matches clienteId as a prefix of the display text. With no match, the
                 ' index is -1 and the combo selection is cleared.
-                Dim index As Integer = CboApiClients.FindString(Vars.DGVReadNullAsEmptyString(dgvR, "clienteId"))
-                CboApiClients.SelectedIndex = index
+                CboApiClients.SelectedIndex = CboApiClients.FindString(Vars.DGVReadNullAsEmptyString(dgvR, "clienteId"))
             Catch ex As Exception
             End Try
         Next
@@ -345,8 +344,7 @@ END;"
             dgvIndex = e.RowIndex
             intId = Vars.DGVReadNullAsEmptyString(dgvR, "id")
             TxbClienteDescripcion.Text = Vars.DGVReadNullAsEmptyString(dgvR, "descripcionCliente")
-            Dim index As Integer = CboApiClients.FindString(Vars.DGVReadNullAsEmptyString(dgvR, "clienteId"))
-            CboApiClients.SelectedIndex = index
+            CboApiClients.SelectedIndex = CboApiClients.FindString(Vars.DGVReadNullAsEmptyString(dgvR, "clienteId"))
         Catch ex As Exception
         End Try
         bolChk = True

@@ -62,14 +62,12 @@ Public Class FrmChgPassWd
         Dim Objcmd As New SqlCommand
         Try
 
-            Dim consql As String
             Using DBSvcCon As New SqlConnection With {
                 .ConnectionString = mStrBDSvcConn
             }
                 DBSvcCon.Open()
                 Objcmd.Connection = DBSvcCon
-                consql = "UPDATE usuarios SET password = @password WHERE lower(usuario) = @usuario;"
-                Objcmd.CommandText = consql
+                Objcmd.CommandText = "UPDATE usuarios SET password = @password WHERE lower(usuario) = @usuario;"
                 Objcmd.Parameters.Add("@password", SqlDbType.Char).Value = PrepSQLString(SimpleHash.ComputeHash(strPass, "SHA256", Nothing))
                 ' Both sides are lowercased, so the user name matches whatever its case.
                 Objcmd.Parameters.AddWithValue("@usuario", strUser.ToLower)

@@ -255,7 +255,7 @@ Public Class FrmData
             DGVStats.RowHeadersDefaultCellStyle.Font = New Font("Consolas", 8, FontStyle.Regular)
             DGVStats.RowHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             DGVStats.RowHeadersVisible = False
-            DGVStats.RowHeadersWidth = "55"
+            DGVStats.RowHeadersWidth = 55
             DGVStats.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             DGVStats.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
             DGVStats.ColumnHeadersVisible = True

@@ -1,6 +1,4 @@
-Imports System.Data.OleDb
 Imports System.IO
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 Imports Newtonsoft.Json
 Imports System.Data.SQLite
 
@@ -155,9 +153,9 @@ Partial Public Class FrmMain
 
         Try
 
-            Using strConn As New SQLiteConnection With {.ConnectionString = Vars.strSQLiteConnString}
-                strConn.Open()
-                objCmd.Connection = strConn
+            Using conn As New SQLiteConnection With {.ConnectionString = Vars.strSQLiteConnString}
+                conn.Open()
+                objCmd.Connection = conn
                 ' The stored value is the CheckState number (Unchecked 0, Checked 1, Indeterminate 2).
                 ' This handler has no bolR guard, so setting Checked during ReadJWTSQLiteCfg also
                 ' writes the row whenever the value changes.
@@ -166,7 +164,7 @@ Partial Public Class FrmMain
                 objCmd.Parameters.Add("@bol", DbType.Int32)
                 objCmd.Parameters("@bol").Value = ChkAccessControl.CheckState
                 objCmd.ExecuteNonQuery()
-                strConn.Close()
+                conn.Close()
             End Using
 
         Catch ex As Exception
@@ -382,15 +380,15 @@ Partial Public Class FrmMain
         If bolR = True Then
             Try
 
-                Using strConn As New SQLiteConnection With {.ConnectionString = Vars.strSQLiteConnString}
-                    strConn.Open()
-                    objCmd.Connection = strConn
+                Using conn As New SQLiteConnection With {.ConnectionString = Vars.strSQLiteConnString}
+                    conn.Open()
+                    objCmd.Connection = conn
                     Dim strSql As String = "UPDATE params Set swagModel = @bol WHERE id = 1;"
                     objCmd.CommandText = strSql
                     objCmd.Parameters.Add("@bol", DbType.Int32)
                     objCmd.Parameters("@bol").Value = VarsSubsFunc.mIntSwagModel
                     objCmd.ExecuteNonQuery()
-                    strConn.Close()
+                    conn.Close()
                 End Using
 
             Catch ex As Exception
@@ -420,11 +418,8 @@ Partial Public Class FrmMain
                         Using dr As SQLiteDataReader = cmd.ExecuteReader()
                             If dr.HasRows Then
 
-                                Dim intColl As Integer
-
                                 While dr.Read
-                                    intColl = CInt(dr(2))
-                                    VarsSubsFunc.mIntSwagModel = intColl
+                                    VarsSubsFunc.mIntSwagModel = CInt(dr(2))
                                 End While
 
                             End If
@@ -569,8 +564,8 @@ Partial Public Class FrmMain
 
                 CboUserClients.DataSource = Nothing
                 CboUserClients.DataSource = Vars.dtClientsCbo
-                CboUserClients.DisplayMember = Vars.dtClientsCbo.Columns("cve_nom").ToString
-                CboUserClients.ValueMember = Vars.dtClientsCbo.Columns("nombreComercial").ToString
+                CboUserClients.DisplayMember = "cve_nom"
+                CboUserClients.ValueMember = "nombreComercial"
 
             End If
         Catch ex As Exception
@@ -590,17 +585,17 @@ Partial Public Class FrmMain
 
                 CboClientsPol.DataSource = Nothing
 
-                ' This is a sort expression, not a filter. ToTable replaces Vars.dtClientsPol with
-                ' the sorted copy, so LoadAutoComplete and later rebinds see rows in this order.
-                Dim rowFilter As String = If(ChkSort.Checked, "cve ASC, NomCom ASC", "NomCom ASC, cve ASC")
+                ' ToTable replaces Vars.dtClientsPol with the sorted copy, so LoadAutoComplete and
+                ' later rebinds see rows in this order.
+                Dim strSort As String = If(ChkSort.Checked, "cve ASC, NomCom ASC", "NomCom ASC, cve ASC")
 
-                Vars.dtClientsPol.DefaultView.Sort = rowFilter
+                Vars.dtClientsPol.DefaultView.Sort = strSort
                 Vars.dtClientsPol = Vars.dtClientsPol.DefaultView.ToTable()
                 Vars.idxClientsPol = BuildIndex(Vars.dtClientsPol, 0)
 
                 CboClientsPol.DataSource = Vars.dtClientsPol
-                CboClientsPol.DisplayMember = Vars.dtClientsPol.Columns("cve_nom").ToString
-                CboClientsPol.ValueMember = Vars.dtClientsPol.Columns("cve").ToString
+                CboClientsPol.DisplayMember = "cve_nom"
+                CboClientsPol.ValueMember = "cve"
                 ' Nothing is preselected after rebinding.
                 CboClientsPol.SelectedIndex = -1
 
@@ -618,9 +613,8 @@ Partial Public Class FrmMain
     ''' </summary>
     Public Shared Function LoadAutoComplete() As AutoCompleteStringCollection
 
-        Dim dt As DataTable = Vars.dtClientsPol.Copy
         Dim myAC As New AutoCompleteStringCollection
-        For Each r As DataRow In dt.Rows
+        For Each r As DataRow In Vars.dtClientsPol.Rows
             myAC.Add(Convert.ToString(r(1)))
         Next
 
@@ -704,7 +698,7 @@ Partial Public Class FrmMain
         BtnLogo.Enabled = True
         BtnCleanLogo.Enabled = True
         ' A new client starts with Suc set to 1.
-        TxbClientsSuc.Text = 1
+        TxbClientsSuc.Text = "1"
 
     End Sub
 

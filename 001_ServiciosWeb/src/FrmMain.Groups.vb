@@ -16,7 +16,7 @@ Partial Public Class FrmMain
         ChkRep.Checked = True
 
         ' The key is left-padded to six digits, e.g. "42" becomes "000042".
-        TxbRep.Text = mStrWebApiServerUri & "/" & TxbCve.Text.ToString.PadLeft(6, "0"c)
+        TxbRep.Text = mStrWebApiServerUri & "/" & TxbCve.Text.PadLeft(6, "0"c)
 
     End Sub
     Private Sub BtnSucAdicionales_Click(sender As Object, e As EventArgs) Handles BtnSucAdicionales.Click
@@ -70,11 +70,6 @@ Partial Public Class FrmMain
         End Try
 
     End Sub
-    Private Sub DgvUsers_SelectionChanged(sender As Object, e As EventArgs) Handles DgvUsers.SelectionChanged
-
-        Dim selCount As Integer = DgvUsers.SelectedRows.Count
-
-    End Sub
     Private Sub ChkOnlyToday_CheckedChanged(sender As Object, e As EventArgs) Handles ChkOnlyToday.CheckedChanged
 
         If ChkOnlyToday.Checked Then
@@ -99,11 +94,11 @@ Partial Public Class FrmMain
         If IsNumeric(TxbMinutes.Text) Then
             ' Keeps the value between 0 and 1440 minutes, one full day.
             If CDbl(TxbMinutes.Text) > 1440 Then
-                TxbMinutes.Text = CStr(1440)
+                TxbMinutes.Text = "1440"
             End If
 
             If CDbl(TxbMinutes.Text) < 0 Then
-                TxbMinutes.Text = CStr(0)
+                TxbMinutes.Text = "0"
             End If
         End If
 
@@ -180,7 +175,7 @@ Partial Public Class FrmMain
                         .Parameters.Add("@id", SqlDbType.Int).Value = Id
                         .Parameters.Add("@Descripcion", SqlDbType.Char).Value = TxbGroupDescripcion.Text
                         cn.Open()
-                        Dim Res As Integer = CInt(cmd.ExecuteScalar)
+                        cmd.ExecuteScalar()
                         .Parameters.Clear()
                     End With
                 End Using
@@ -224,18 +219,15 @@ Partial Public Class FrmMain
                 For Each dRow As DataRow In Vars.dtGruposGpo.Rows
                     ' Skips the blank row, whose id is DBNull.
                     If Not IsDBNull(dRow.Item("id")) Then
-                        Dim Id As String = dRow.Item("id").ToString
-                        Dim Desc As String = dRow.Item("Descripcion").ToString
-                        Dim strCveDesc As String = Id & " - " & Desc
-                        dRow.Item(2) = strCveDesc
+                        dRow.Item(2) = dRow.Item("id").ToString & " - " & dRow.Item("Descripcion").ToString
                     End If
                 Next
 
                 CboGpos.DataSource = Nothing
 
                 CboGpos.DataSource = Vars.dtGruposGpo
-                CboGpos.DisplayMember = Vars.dtGruposGpo.Columns("cve_des").ToString
-                CboGpos.ValueMember = Vars.dtGruposGpo.Columns("id").ToString
+                CboGpos.DisplayMember = "cve_des"
+                CboGpos.ValueMember = "id"
 
                 CboGpos.SelectedIndex = -1
 

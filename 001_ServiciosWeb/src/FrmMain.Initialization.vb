@@ -1,6 +1,4 @@
 Imports System.Data
-Imports System.Data.Common
-Imports System.Data.OleDb
 Imports System.Data.SqlClient
 Imports System.Xml
 Imports System.IO
@@ -179,10 +177,7 @@ Partial Public Class FrmMain
             For Each row As DataRow In dtClientsCbo.Rows
                 If IsDBNull(row.Item("cliente_cve")) Then
                 Else
-                    Dim key As String = row.Item("cliente_cve").ToString
-                    Dim val0 As String = row.Item("nombreComercial").ToString
-                    Dim val1 As String = key & " - " & val0
-                    row.Item(2) = val1
+                    row.Item(2) = row.Item("cliente_cve").ToString & " - " & row.Item("nombreComercial").ToString
                 End If
             Next
 
@@ -216,9 +211,7 @@ Partial Public Class FrmMain
         ' empty table created above and the client combo is not refilled.
         mDatabase = "BDOpe_" & mStrSQLLicense & "_" & DateTime.Now.Year.ToString
         If Not DatabaseExists(mDatabase) Then
-            Dim yearint As Integer = CInt(DateTime.Now.Year.ToString)
-            yearint -= 1
-            mDatabase = "BDOpe_" & mStrSQLLicense & "_" & yearint.ToString
+            mDatabase = "BDOpe_" & mStrSQLLicense & "_" & (DateTime.Now.Year - 1).ToString
             If Not DatabaseExists(mDatabase) Then
                 Exit Sub
             End If
@@ -259,11 +252,8 @@ Partial Public Class FrmMain
             dtClientsPol.Columns.Add("cve_nom").SetOrdinal(1)
 
             For Each row As DataRow In dtClientsPol.Rows
-                Dim key As String = row.Item("cve").ToString
-                Dim val0 As String = row.Item("nomCom").ToString
-                Dim val1 As String = key & " - " & val0
                 ' For example, cve "001" with nomCom "Tienda" gives "001 - Tienda".
-                row.Item(1) = val1
+                row.Item(1) = row.Item("cve").ToString & " - " & row.Item("nomCom").ToString
             Next
 
             idxClientsPol = BuildIndex(dtClientsPol, 0)
@@ -332,12 +322,10 @@ Partial Public Class FrmMain
         Try
             Dim doc As New XmlDocument
             doc.Load(strPath & "\Web.config")
-            Dim rootElem As XmlElement = doc.DocumentElement
             ' Every failure, including a missing key, returns this error text instead of throwing.
             ' Callers get a string either way.
             Return TryCast(doc.SelectSingleNode("//appSettings").SelectSingleNode(String.Format("//add[@key='{0}']", key)), XmlElement).GetAttribute("value")
         Catch ex As Exception
-            ex.Message.ToString()
             Return "Error reading key: " & key
         End Try
     End Function
@@ -389,7 +377,7 @@ Partial Public Class FrmMain
             rKey.Close()
             Dim strSP As String = strP
             ' With no starting path, browsing starts at the root of the system drive.
-            If strP = Nothing Or strP = String.Empty Or strP = "" Then
+            If strP = "" Then
                 strSP = System.IO.Path.GetPathRoot(Environment.SystemDirectory)
             End If
             Dim fdlg As New FolderBrowserDialog
@@ -397,8 +385,8 @@ Partial Public Class FrmMain
             fdlg.ShowNewFolderButton = False
             fdlg.SelectedPath = strSP
             fdlg.Description = "API Root Location"
-            Dim strRslt As DialogResult = fdlg.ShowDialog()
-            If strRslt = sw.DialogResult.OK Or strRslt = sw.DialogResult.Yes Then
+            Dim dlgResult As DialogResult = fdlg.ShowDialog()
+            If dlgResult = sw.DialogResult.OK Or dlgResult = sw.DialogResult.Yes Then
                 ' The trailing backslash lets callers append names directly, as in mPathWEBAPI &
                 ' "Cfg\".
                 GetAPIFolder = fdlg.SelectedPath & "\"
@@ -469,7 +457,7 @@ Partial Public Class FrmMain
                 AppCfgData.LastRun = DateTime.Now
                 AppCfgData.Roles = lstRoles
                 AppCfgData.LastUser = "admin"
-                Dim strJson As String = JsonConvert.SerializeObject(AppCfgData, Newtonsoft.Json.Formatting.Indented).ToString
+                Dim strJson As String = JsonConvert.SerializeObject(AppCfgData, Newtonsoft.Json.Formatting.Indented)
                 Using writer As New StreamWriter(mPathCfgFile, False)
                     writer.WriteLine(strJson)
                 End Using
@@ -518,8 +506,8 @@ Partial Public Class FrmMain
             intCountPdv = 0
             dtS = New DataTable
             Using connection As New SqlClient.SqlConnection(mStrBDDatConn)
-                Using command As New SqlClient.SqlDataAdapter("SELECT cliente, sucursal, descripcion, sistema from reportsData", connection)
-                    command.Fill(dtS)
+                Using adapter As New SqlClient.SqlDataAdapter("SELECT cliente, sucursal, descripcion, sistema from reportsData", connection)
+                    adapter.Fill(dtS)
                 End Using
             End Using
             ' With no rows both counts stay 0, so the boxes show "0".

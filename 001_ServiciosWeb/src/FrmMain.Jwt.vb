@@ -39,7 +39,7 @@ Partial Public Class FrmMain
             JwtCfgData.JWT_SQLSVC_SERVER = JWT_SQLSVC_SERVER
             JwtCfgData.JWT_WEBAPI_SERVER_URI = JWT_WEBAPI_SERVER_URI
 
-            Dim strJwtCfgData As String = JsonConvert.SerializeObject(JwtCfgData, Formatting.Indented).ToString
+            Dim strJwtCfgData As String = JsonConvert.SerializeObject(JwtCfgData, Formatting.Indented)
 
             '' Save  ----------------------------
             Try
@@ -53,7 +53,7 @@ Partial Public Class FrmMain
                 End Using
                 ' Setting Checked from code raises ChkWebCfg_CheckedChanged, so the web config
                 ' group is disabled here too, but only if the box was checked before this line.
-                ChkWebCfg.Checked = 0
+                ChkWebCfg.Checked = False
                 ' The Using block has already closed the writer here, so the file is flushed
                 ' before ReadCFGData reads it back.
                 ReadCFGData()
@@ -70,24 +70,23 @@ Partial Public Class FrmMain
 
                 '' Guarda los parametros en SQLite ===============================================
                 Try
-                    Dim Db As New SQLiteCommand
+                    Dim cmd As New SQLiteCommand
                     conn = New SQLiteConnection()
                     conn.ConnectionString = strSQLiteConnString
                     conn.Open()
-                    Db.Connection = conn
+                    cmd.Connection = conn
 
                     ' Only the row with id 1 is updated. If that row is missing, ExecuteNonQuery
                     ' changes nothing and raises no error, so the flags are not stored.
-                    Dim strCmd As String = "UPDATE params Set debug = @bol, cloudReps = @cloudReps, pdfGen = @pdfGen WHERE id = 1;"
-                    Db.CommandText = strCmd
-                    Db.Parameters.Add("@bol", DbType.Int32)
-                    Db.Parameters("@bol").Value = mBolDebug
-                    Db.Parameters.Add("@cloudReps", DbType.Int32)
-                    Db.Parameters("@cloudReps").Value = mBolCloudReps
-                    Db.Parameters.Add("@pdfGen", DbType.Int32)
-                    Db.Parameters("@pdfGen").Value = mBolPdfGen
+                    cmd.CommandText = "UPDATE params Set debug = @bol, cloudReps = @cloudReps, pdfGen = @pdfGen WHERE id = 1;"
+                    cmd.Parameters.Add("@bol", DbType.Int32)
+                    cmd.Parameters("@bol").Value = mBolDebug
+                    cmd.Parameters.Add("@cloudReps", DbType.Int32)
+                    cmd.Parameters("@cloudReps").Value = mBolCloudReps
+                    cmd.Parameters.Add("@pdfGen", DbType.Int32)
+                    cmd.Parameters("@pdfGen").Value = mBolPdfGen
 
-                    Db.ExecuteNonQuery()
+                    cmd.ExecuteNonQuery()
                     conn.Close()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -174,7 +173,7 @@ Partial Public Class FrmMain
             dgv.AdvancedCellBorderStyle.Bottom = DataGridViewAdvancedCellBorderStyle.None
             dgv.AdvancedCellBorderStyle.Top = DataGridViewAdvancedCellBorderStyle.None
 
-            dgv.RowTemplate.ReadOnly = 0
+            dgv.RowTemplate.ReadOnly = False
             ' RowTemplate only affects rows created after this call. Rows that already exist keep
             ' their height.
             dgv.RowTemplate.Height = 20
@@ -184,7 +183,7 @@ Partial Public Class FrmMain
             dgv.RowHeadersDefaultCellStyle.Font = New Font("Consolas", 8, FontStyle.Regular)
             dgv.RowHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             dgv.RowHeadersVisible = False
-            dgv.RowHeadersWidth = "55"
+            dgv.RowHeadersWidth = 55
             dgv.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             dgv.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
             dgv.ColumnHeadersVisible = True
@@ -339,13 +338,13 @@ Partial Public Class FrmMain
             JwtCfgData.JWT_SQLITE_PASSWORD = "SQLITE_PASSWORD_PLACEHOLDER"
             ' For a host named SRV1 this gives "SRV1\SQLExpress,1433", a named instance with an
             ' explicit port.
-            JwtCfgData.JWT_SQLPOL_SERVER = System.Net.Dns.GetHostName.ToString & "\SQLExpress,1433"
+            JwtCfgData.JWT_SQLPOL_SERVER = System.Net.Dns.GetHostName & "\SQLExpress,1433"
             JwtCfgData.JWT_EXPIRE_MINUTES = 5
             JwtCfgData.JWT_SQL_LICENSE = "SQL_LICENSE_PLACEHOLDER"
-            JwtCfgData.JWT_SQLSVC_SERVER = System.Net.Dns.GetHostName.ToString & "\SQLExpress,1433"
+            JwtCfgData.JWT_SQLSVC_SERVER = System.Net.Dns.GetHostName & "\SQLExpress,1433"
             JwtCfgData.JWT_WEBAPI_SERVER_URI = "https://api-host.example:11200/api"
 
-            Dim strJwtCfgData As String = JsonConvert.SerializeObject(JwtCfgData, Formatting.Indented).ToString
+            Dim strJwtCfgData As String = JsonConvert.SerializeObject(JwtCfgData, Formatting.Indented)
 
             '' Save  ----------------------------
             Using writer As New System.IO.StreamWriter(mStrJWTParametersFile, False)

@@ -50,7 +50,6 @@ Public Class FrmTokens
                         DGVTokens.DataSource = bsData
                         DGVTokensFormat()
 
-                        dtUsersCbo = New DataTable
                         ' Works on a copy so that removing columns leaves Vars.dtUsers intact.
                         ' Remove throws if a column is absent, which skips the rest of this load.
                         dtUsersCbo = Vars.dtUsers.Copy
@@ -139,7 +138,7 @@ Public Class FrmTokens
             DGVTokens.RowHeadersDefaultCellStyle.Font = New Font("Consolas", 8, FontStyle.Regular)
             DGVTokens.RowHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             DGVTokens.RowHeadersVisible = False
-            DGVTokens.RowHeadersWidth = "55"
+            DGVTokens.RowHeadersWidth = 55
             DGVTokens.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             DGVTokens.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
             DGVTokens.ColumnHeadersVisible = True
@@ -239,9 +238,8 @@ Public Class FrmTokens
     ''' </summary>
     Private Sub CboUsers_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboUsers.SelectedIndexChanged
         If CboUsers.Items.Count > 0 Then
-            Dim userID As String = CboUsers.SelectedValue.ToString
-            TxbUsername.Text = userID
-            userID = CboUsers.Text.ToString
+            TxbUsername.Text = CboUsers.SelectedValue.ToString
+            Dim userID As String = CboUsers.Text
             Dim userString As String = String.Empty
             Dim baseString As String = String.Empty
 

@@ -11,29 +11,8 @@ Public Class FrmTxb
     End Sub
 
     Private Sub FrmTxb_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Select Case intOption
-            Case 0
-                TxbJSON.Text = Vars.mStrJsonRequest
-                TxbJSON.DeselectAll()
-            Case 1
-                TxbJSON.Text = Vars.mStrJsonRequest
-                TxbJSON.DeselectAll()
-            Case 2
-                TxbJSON.Text = Vars.mStrJsonRequest
-                TxbJSON.DeselectAll()
-            Case 3
-                TxbJSON.Text = Vars.mStrJsonRequest
-                TxbJSON.DeselectAll()
-            Case 4
-                TxbJSON.Text = Vars.mStrJsonRequest
-                TxbJSON.DeselectAll()
-            Case 5
-                TxbJSON.Text = Vars.mStrJsonRequest
-                TxbJSON.DeselectAll()
-            Case Else
-                TxbJSON.Text = Vars.mStrJsonRequest
-                TxbJSON.DeselectAll()
-        End Select
+        TxbJSON.Text = Vars.mStrJsonRequest
+        TxbJSON.DeselectAll()
     End Sub
 
     ''' <summary>
