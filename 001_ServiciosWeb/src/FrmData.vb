@@ -100,8 +100,8 @@ Public Class FrmData
         Filter()
     End Sub
     Public Sub Filter()
-        Dim filt As New String(String.Empty)
-        Dim prefltr As New String(String.Empty)
+        Dim filt As String = String.Empty
+        Dim prefltr As String = String.Empty
         ' An invalid expression throws when assigned to bsData.Filter, and the message is shown to
         ' the user.
         Try

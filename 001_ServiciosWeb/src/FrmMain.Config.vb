@@ -159,8 +159,7 @@ Partial Public Class FrmMain
                 ' The stored value is the CheckState number (Unchecked 0, Checked 1, Indeterminate 2).
                 ' This handler has no bolR guard, so setting Checked during ReadJWTSQLiteCfg also
                 ' writes the row whenever the value changes.
-                Dim strSql As String = "UPDATE params Set swagAuth = @bol WHERE id = 1;"
-                objCmd.CommandText = strSql
+                objCmd.CommandText = "UPDATE params Set swagAuth = @bol WHERE id = 1;"
                 objCmd.Parameters.Add("@bol", DbType.Int32)
                 objCmd.Parameters("@bol").Value = ChkAccessControl.CheckState
                 objCmd.ExecuteNonQuery()
@@ -383,8 +382,7 @@ Partial Public Class FrmMain
                 Using conn As New SQLiteConnection With {.ConnectionString = Vars.strSQLiteConnString}
                     conn.Open()
                     objCmd.Connection = conn
-                    Dim strSql As String = "UPDATE params Set swagModel = @bol WHERE id = 1;"
-                    objCmd.CommandText = strSql
+                    objCmd.CommandText = "UPDATE params Set swagModel = @bol WHERE id = 1;"
                     objCmd.Parameters.Add("@bol", DbType.Int32)
                     objCmd.Parameters("@bol").Value = VarsSubsFunc.mIntSwagModel
                     objCmd.ExecuteNonQuery()

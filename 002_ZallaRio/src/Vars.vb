@@ -52,9 +52,9 @@ Public Module VarsSubsFunc
 
     Public mPathMVCFiles As String
 
-    Public mDllStatus As New String(String.Empty)
+    Public mDllStatus As String = String.Empty
 
-    Public mDllMsg As New String(String.Empty)
+    Public mDllMsg As String = String.Empty
 
     Public mIp As String
 
