@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' ServiciosWeb's login, settings, Swagger, tokens, Kardex, IIS, groups and hidden-tab jobs,
+''' ServiciosWeb's login, settings, Swagger, tokens, Kardex, IIS, groups and hidden tabs,
 ''' through FrmMain as the program starts it.
 ''' </summary>
 Public Class ServiciosWebTests

@@ -1,7 +1,7 @@
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' ZallaRio's jobs through Manager, as the web API calls it, against the SQL Server stand-in.
+''' ZallaRio's Manager functions, called as the web API calls them, against the SQL Server stand-in.
 ''' </summary>
 Public Class ZallaRioTests
 
